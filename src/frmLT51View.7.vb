@@ -1,0 +1,221 @@
+Option Strict Off
+Option Explicit On
+
+Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
+
+Partial Public Class frmLT51View
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' The reading each source gave while relative mode was off: 0 for the instruments, 1 to 3
+    ''' for READ1 to READ3.
+    ''' </summary>
+    Dim RelData(3) As Single
+
+    Private Sub frmLT51View_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        InitialiseConfigArrays()
+        InitialiseTemplates()
+        cbxUSBPort.Items.AddRange(System.IO.Ports.SerialPort.GetPortNames())
+    End Sub
+
+    Private Sub tmrComms_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrComms.Tick
+        ' Ends the wait that started the timer.
+        tmrComms.Enabled = False
+        TimerExpired = True
+    End Sub
+
+    ''' <summary>
+    ''' Takes the waiting reply into RxData and sets the flags the waits in Defs poll: every reply
+    ''' sets A51Responds, the sync acknowledge sets PCSYNCok and the DSP codes their own flags.
+    ''' </summary>
+    Private Sub SerialPortUSB_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles SerialPortUSB.DataReceived
+        Try
+            SerialPortUSB.Read(RxData, 0, Math.Min(SerialPortUSB.BytesToRead, RxData.Length))
+        Catch ex As InvalidOperationException
+            Exit Sub ' the port closed as the reply came in
+        End Try
+        Select Case RxData(0)
+            Case ACKCMD
+                PCSYNCok = True
+            Case DSPCODE_ERASED
+                DSPEraseOk = True
+            Case DSPCODE_PROG
+                DSPProgOk = True
+        End Select
+        A51Responds = True
+    End Sub
+
+    Private Sub cbxUSBPort_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxUSBPort.SelectedIndexChanged
+        Try
+            SerialPort = CByte(Mid(cbxUSBPort.Text, 4))
+            ConnectLT51(Me)
+            If lblToolStrip.Text = "" Then MsgBox("Error:  Cannot find LT51 on " & cbxUSBPort.Text)
+        Catch ex As Exception
+            lblToolStrip.Text = ""
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Returns the ConfigValue of the first ConfigString entry with this name: the ConfigData slot
+    ''' for a setting name, the value for an option.
+    ''' </summary>
+    Private Function findConfig(ByVal Name As String) As Byte
+        For i As Integer = 0 To ConfigString.Length - 1
+            If String.Equals(ConfigString(i), Name.Trim(), StringComparison.OrdinalIgnoreCase) Then Return ConfigValue(i)
+        Next
+        Throw New LT51Exception("Error:  " & Name & " is not an LT51 setting")
+    End Function
+
+    ''' <summary>
+    ''' With relative mode off a reading becomes its source's reference; with it on, the reading
+    ''' is given relative to that reference.
+    ''' </summary>
+    Private Sub updateRELData(Optional ByVal Source As Integer = 0)
+        If RelMode Then
+            DataRead = DataRead - RelData(Source)
+        Else
+            RelData(Source) = DataRead
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Sends one command of the LT51 command language (cbxLT51Cmd's list and the LT51: lines):
+    ''' CONFIG reads the unit's configuration, graph and readings; READ1 to READ3 print a reading,
+    ''' checked against ":limit[:limit]" when given; TXLEVEL:, TXFREQ: and CENTERFREQ: take numbers;
+    ''' every other SETTING:OPTION is looked up in the ConfigString and ConfigValue tables. Of three
+    ''' parts the last two name the setting and its option.
+    ''' </summary>
+    Public Sub SendLT51Cmd(ByVal Command As String)
+        Dim Parts() As String = Command.Trim().Split(":"c)
+        Dim Bytes() As Byte
+        Select Case Parts(0).ToUpper()
+            Case "CONFIG"
+                TxPCMEMWRITECMD(Me, CONFIGLT51CMD, 0, 0, 0, 0)
+                Dim Ofs As Integer = NumConfigs + Num_X_Values
+                Array.Copy(RxData, ConfigData, Math.Min(CInt(NumConfigs), ConfigData.Length))
+                For i As Integer = 0 To Num_X_Values - 1
+                    GraphData(i) = RxData(NumConfigs + i)
+                Next
+                CenterFreq = BitConverter.ToInt32(RxData, Ofs)
+                TxFreq = BitConverter.ToInt32(RxData, Ofs + 4)
+                TxLevel = BitConverter.ToInt16(RxData, Ofs + 8)
+                For i As Integer = 0 To 2
+                    DMMMeter(i) = BitConverter.ToInt32(RxData, Ofs + 10 + 4 * i)
+                Next
+                StartFreq = BitConverter.ToInt32(RxData, Ofs + 22)
+                MkrPos = GRAPH_X_OFS + ConfigData(MKR)
+                picConfigScreen.Refresh()
+            Case "READ1", "READ2", "READ3"
+                Dim Source As Integer = Val(Mid(Parts(0), 5))
+                TxPCMEMREADCMD(Me, READDATA1CMD + Source - 1, 0, 0, 4)
+                DataRead = BitConverter.ToInt32(RxData, 0) / 1000
+                updateRELData(Source)
+                printDebug(VB6.Format(DataRead, "0.000") & ",")
+                If Parts.Length > 1 Then
+                    ' The limits as SendINSTRCmd reads them: one gives ±Tolerance around 0, two
+                    ' give the range between them.
+                    Tolerance = Val(Parts(1))
+                    Nominal = 0
+                    If Parts.Length > 2 Then
+                        Tolerance = (Val(Parts(2)) - Tolerance) / 2
+                        Nominal = Val(Parts(2)) - Tolerance
+                    End If
+                    checkTolerance()
+                End If
+            Case "TXLEVEL"
+                TxLevel = CShort(Val(Parts(1)) * 100)
+                Bytes = BitConverter.GetBytes(TxLevel)
+                TxPCMEMWRITECMD(Me, CONFIGTXLEVELCMD, Bytes(0), Bytes(1), 0, 0)
+            Case "TXFREQ"
+                TxFreq = Val(Parts(1))
+                Bytes = BitConverter.GetBytes(TxFreq)
+                TxPCMEMWRITECMD(Me, CONFIGTXFREQCMD, Bytes(0), Bytes(1), Bytes(2), Bytes(3))
+            Case "CENTERFREQ"
+                CenterFreq = Val(Parts(1))
+                Bytes = BitConverter.GetBytes(CenterFreq)
+                TxPCMEMWRITECMD(Me, CONFIGCENTERFREQCMD, Bytes(0), Bytes(1), Bytes(2), Bytes(3))
+            Case Else
+                If Parts.Length < 2 Then Throw New LT51Exception("Error:  " & Command & " is not an LT51 command")
+                Dim Slot As Byte = findConfig(Parts(Parts.Length - 2))
+                Dim Value As Integer
+                Dim Opt As String = Parts(Parts.Length - 1).Trim()
+                If Not IsNumeric(Opt) Then
+                    Value = findConfig(Opt)
+                ElseIf Slot = DECIMATION Then
+                    ' A bandwidth in Hz: the finest resolution whose graph still spans it.
+                    Value = 0
+                    While Value < MAXDECIMATION AndAlso FreqRes(Value + 1) * Num_X_Values >= Val(Opt)
+                        Value = Value + 1
+                    End While
+                Else
+                    Value = CByte(Val(Opt))
+                End If
+                TxPCMEMWRITECMD(Me, CONFIGSETTINGCMD, Slot, Value, 0, 0)
+                ConfigData(Slot) = Value
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Lists the plotted values of the graph or recorder on show, one item per marker position:
+    ''' item i is the column at MkrPos GRAPH_X_OFS + i.
+    ''' </summary>
+    Public Sub UpdateGraphValues()
+        Dim Sample As Integer
+        lstGraphValues.Items.Clear()
+        If LCDDisplay = LCDRECORDERDISPLAY Then
+            For i As Integer = 0 To NUM_X_RECVALUES - 1
+                Sample = Int(RecGraphXStart + RecGraphXScale * i)
+                If Sample >= NumRecorderResults Then Exit For
+                lstGraphValues.Items.Add(DisplayDateTime(StartYear, StartMonth, StartDay, Sample * RecSamplingInterval(ConfigData(36))) & vbTab & _
+                    VB6.Format(BitConverter.ToInt16(RecResultArray, 2 * Sample) / 100, "0.00"))
+            Next
+        ElseIf LCDDisplay = LCDGRAPHDISPLAY Then
+            For i As Integer = 0 To Num_X_Values - 1
+                lstGraphValues.Items.Add(formatFREQ5(StartFreq + FreqRes(ConfigData(4)) * i) & " kHz" & vbTab & _
+                    VB6.Format(GraphData(i) / 100, "0.00") & getYAXISUnits())
+            Next
+        End If
+        lstGraphValues.Visible = lstGraphValues.Items.Count > 0
+    End Sub
+
+    ''' <summary>
+    ''' Reads an LT51 recorder .bin file: the saved-test header (date, time, frequencies, level and
+    ''' configs), the 4-byte count at FLASHCOUNT_OFS and the Int16 results from FLASHRESULT_OFS.
+    ''' </summary>
+    Public Sub Read_RecorderFile(ByVal FileName As String)
+        Try
+            Dim Record() As Byte = System.IO.File.ReadAllBytes(FileName)
+            If Record.Length < FLASHRESULT_OFS Then Throw New LT51Exception("Error:  " & FileName & " is not an LT51 recorder file")
+            Dim Count As UInt32 = BitConverter.ToUInt32(Record, FLASHCOUNT_OFS)
+            If Record.Length < FLASHRESULT_OFS + 2L * Count Then
+                Throw New LT51Exception("Error:  " & FileName & " holds fewer than its " & Count & " results")
+            End If
+            Dim Header As String = System.Text.Encoding.ASCII.GetString(Record, 0, HEADER_SPACE)
+            StartDay = Val(Mid(Header, DAY_OFS + 1, 2))
+            StartMonth = Val(Mid(Header, MONTH_OFS + 1, 2))
+            StartYear = Val(Mid(Header, YEAR_OFS + 1, 2))
+            StartHrs = Val(Mid(Header, HOURS_OFS + 1, 2))
+            StartMins = Val(Mid(Header, MINUTES_OFS + 1, 2))
+            StartSecs = Val(Mid(Header, SECONDS_OFS + 1, 2))
+            StartTime = StartHrs * 3600 + StartMins * 60 + StartSecs
+            CenterFreq = BitConverter.ToInt32(Record, CENTERFREQ_OFS)
+            TxFreq = BitConverter.ToInt32(Record, TXFREQ_OFS)
+            TxLevel = BitConverter.ToInt16(Record, TXLEVEL_OFS)
+            Array.Copy(Record, CONFIG_OFS, ConfigData, 0, NUM_SAVE_CONFIGS)
+            NumRecorderResults = Count
+            ReDim RecResultArray(2 * Count + 1)
+            Array.Copy(Record, FLASHRESULT_OFS, RecResultArray, 0, 2 * Count)
+            LCDDisplay = LCDRECORDERDISPLAY
+            RecZoom = 0
+            RecGraphXStart = 0
+            RecGraphXScale = NumRecorderResults / NUM_X_RECVALUES
+            MkrPos = 152
+            UpdateGraphValues()
+            picLCDScreen.Refresh()
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,114 @@
+Imports System.Diagnostics
+Imports System.Threading
+
+''' <summary>
+''' Starts LT51View once, as its own start does (the VB application framework with the default
+''' instance as main form), on a thread of its own, and runs test steps on that thread. Stand-ins
+''' for the LT51 are started behind socat on a COMn port file in the working folder.
+''' </summary>
+Public Module Harness
+    Private Window As LT51View.frmLT51View
+    Public ReadOnly Dialogs As New List(Of String)
+
+    Public Function MainWindow() As LT51View.frmLT51View
+        SyncLock Dialogs
+            If Window Is Nothing Then
+                Dim UiThread As New Thread(Sub() LT51View.My.MyProject.Application.Run(New String() {}))
+                UiThread.SetApartmentState(ApartmentState.STA)
+                UiThread.IsBackground = True
+                UiThread.Start()
+                Dim Waited As Integer = 0
+                While Application.OpenForms.Count = 0 OrElse Not Application.OpenForms(0).IsHandleCreated
+                    Thread.Sleep(50)
+                    Waited += 50
+                    If Waited > 30000 Then Throw New TimeoutException("LT51View did not start")
+                End While
+                Window = DirectCast(Application.OpenForms(0), LT51View.frmLT51View)
+            End If
+            Return Window
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' Runs a step on the program's thread. Each dialog it opens is handed to Answer, which fills
+    ''' or clicks it; message boxes are answered with their first button unless Answer says
+    ''' otherwise. The text of every dialog lands in Dialogs.
+    ''' </summary>
+    Public Sub OnUI(ByVal Stepping As Action, Optional ByVal Answer As Func(Of Form, Boolean) = Nothing)
+        Dim w As LT51View.frmLT51View = MainWindow()
+        w.Invoke(Sub()
+                     Dim Watcher As New System.Windows.Forms.Timer With {.Interval = 100}
+                     Dim Seen As New HashSet(Of Form)
+                     AddHandler Watcher.Tick, Sub()
+                                                  For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                                      If f Is w OrElse Not f.Visible OrElse Seen.Contains(f) Then Continue For
+                                                      If TypeOf f Is LT51View.frmPrompt Then Continue For
+                                                      Seen.Add(f)
+                                                      Dialogs.Add(DialogText(f))
+                                                      If Answer Is Nothing OrElse Not Answer(f) Then Click(f, "")
+                                                  Next
+                                              End Sub
+                     Watcher.Start()
+                     Try
+                         Stepping()
+                     Finally
+                         Watcher.Stop()
+                         Watcher.Dispose()
+                     End Try
+                 End Sub)
+    End Sub
+
+    ''' <summary>A message box's text, or a dialog's caption.</summary>
+    Public Function DialogText(ByVal f As Form) As String
+        Dim Field = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If Field IsNot Nothing Then Return CStr(Field.GetValue(f))
+        Return f.Text
+    End Function
+
+    ''' <summary>Clicks the dialog's button whose text starts with Caption ("" for the first).</summary>
+    Public Sub Click(ByVal f As Form, ByVal Caption As String)
+        Dim Button = AllControls(f).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "").StartsWith(Caption, StringComparison.OrdinalIgnoreCase))
+        If Button IsNot Nothing Then Button.PerformClick() Else f.Close()
+    End Sub
+
+    Public Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    ''' <summary>Starts the LT51 stand-in with this state on COMn in the working folder.</summary>
+    Public Function StandIn(ByVal State As String, Optional ByVal Port As Integer = 7) As Process
+        Dim StateFile As String = Path.GetFullPath("COM" & Port & ".state")
+        File.WriteAllText(StateFile, State)
+        Dim Exe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/LT51StandIn/bin/Debug/net48/LT51StandIn.exe"))
+        Dim Socat As Process = Process.Start(New ProcessStartInfo("socat", "PTY,link=COM" & Port & ",raw,echo=0 EXEC:""mono " & Exe & " " & StateFile & """") With {.UseShellExecute = False})
+        Dim Waited As Integer = 0
+        While Not File.Exists("COM" & Port)
+            Thread.Sleep(50)
+            Waited += 50
+            If Waited > 10000 Then Throw New TimeoutException("socat made no COM" & Port)
+        End While
+        Return Socat
+    End Function
+
+    Public Sub StopStandIn(ByVal Socat As Process)
+        If Not Socat.HasExited Then Socat.Kill()
+        Socat.WaitForExit()
+        Thread.Sleep(100)
+    End Sub
+
+    ''' <summary>The sample state that ships with the stand-in.</summary>
+    Public Function SampleState() As String
+        Return File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/LT51StandIn/sample.state"))
+    End Function
+
+    ''' <summary>Chooses COMn in the USB Port box, as the user does.</summary>
+    Public Sub ChoosePort(ByVal Port As Integer, Optional ByVal Answer As Func(Of Form, Boolean) = Nothing)
+        OnUI(Sub()
+                 Dim Box As ComboBox = MainWindow().cbxUSBPort
+                 Box.Items.Clear()
+                 Box.Items.AddRange(Directory.GetFiles(".", "COM*").Select(Function(f) Path.GetFileName(f)).Where(Function(n) Not n.Contains(".")).ToArray())
+                 Box.SelectedIndex = -1
+                 Box.SelectedItem = "COM" & Port
+             End Sub, Answer)
+    End Sub
+End Module
