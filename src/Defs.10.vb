@@ -19,10 +19,7 @@ Partial Module Defs
 
 #Region " Configuration Data LT51 Definitions "
 
-    Public Const MAXUPLOADBYTES As Integer = &H2AF8 '11,000 decimal
 
-    Public Const BSL_TXBLK As Integer = 18 'dimension=32
-    Public Const BSL_MEMOFFSET As Integer = 33 'dimension= 128 max
 
 #End Region
 

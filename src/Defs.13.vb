@@ -34,7 +34,6 @@ Partial Module Defs
         down
     End Enum
 
-    Public Const DMMID_OFS As Integer = &H50
 
     Public Sub ShowRecGraphData(ByVal gr As Graphics)
         Dim i As Integer

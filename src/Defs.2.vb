@@ -77,7 +77,6 @@ Partial Module Defs
     Public Const MinTxPwr As Short = -80
     Public ChangeFreq As Boolean
     Public FreqRes(10) As Single
-    Public CheckScreenSize As Signal()
     Public CenterFrequencyEntries() As Integer
     Public ConfigString(150) As String '{150}
     Public ConfigValue(150) As Byte '{150}
@@ -191,8 +190,6 @@ Partial Module Defs
     Public templateISDNNEXT() As Byte = {65, 65, 65, 65, 65, 65, 65, 65}
     Public templateISDNFEXT() As Byte = {65, 65, 65, 65, 65, 65, 65, 65}
     Public myKeycode, myModifiers As Short
-    Public Const ALInput_DATA_BIT As Short = DSPCODE_READ_FAST_ADC_LT 'DSPCODE_READ_ADC_LT
-    Public Const Input90_DATA_BIT As Short = DSPCODE_READ_FAST_ADC_LT 'DSPCODE_READ_HYBRID_ERR
     Public Const HP3589A_NUM_DATA_POINTS As Short = 30
     ''' <summary>
     ''' Keep the entry count equal to HP3589A_NUM_DATA_POINTS (30 now), since the constant does not

@@ -6,7 +6,6 @@ Imports System.Drawing
 Imports Microsoft.VisualBasic.Compatibility
 
 Partial Module Defs
-    Public Const FLASHCOUNT_OFS As Integer = &H40%
 
     Sub CommsDelay(ByVal obj As Object, ByRef delaytime As Integer)
         ' Disabling before resetting the flag and interval restarts any countdown already running,

@@ -5,11 +5,6 @@ Imports System.Text.RegularExpressions
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Module Defs
 
-    Public Const E2P_GRAPH_STARTPAGE As Integer = 2 * 8 + 5
-    Public Const THD As Short = &H1S
-    Public Const SNR As Short = &H2S
-    Public Const SINAD As Short = &H3S
-    Public Const SFDR As Short = &H4S
     ''' <summary>
     ''' Draws one full graph frame and appends the plotted values as comma-separated lines to
     ''' TestSaveString. It never clears TestSaveString, so the caller resets it between saves.

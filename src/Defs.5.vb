@@ -1,10 +1,6 @@
 Imports System.Drawing.Drawing2D
 
 Partial Module Defs
-    Public Const FLASHCOUNT_OFS = 64
-    Public Const BSL_TXPWORD = 16
-    Public Const BSL_ERASE = 22
-    Public Const BSL_MASSERASE = 24
     '
     '
 

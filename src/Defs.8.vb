@@ -1,15 +1,10 @@
 Partial Module Defs
 
-    ''' <summary>
-    ''' This also serves as config index 64 for the fifth gain step.
-    ''' </summary>
-    Public Const FLASHCOUNT_OFS = 64
 
     'ZValue strings
 
     'SourceValue strings
 
-    Public Const BSL_TXPWORD = 16
 
 
     ''' <summary>

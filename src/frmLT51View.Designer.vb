@@ -1,5 +1,21 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmLT51View
     Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -1344,4 +1360,95 @@ Partial Class frmLT51View
         Me.PerformLayout()
 
     End Sub
+    Friend WithEvents cbxUSBPort As System.Windows.Forms.ComboBox
+    Public WithEvents picProgress As System.Windows.Forms.PictureBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents lblProgress As System.Windows.Forms.Label
+    Public WithEvents tmrComms As System.Windows.Forms.Timer
+    Friend WithEvents TabFactory As System.Windows.Forms.TabPage
+    Friend WithEvents btnResetLT51 As System.Windows.Forms.Button
+    Friend WithEvents btnCalibrateFDR As System.Windows.Forms.Button
+    Friend WithEvents btnClearRxCal As System.Windows.Forms.Button
+    Friend WithEvents btnCalRxFreqResp As System.Windows.Forms.Button
+    Friend WithEvents btnClearTxCal As System.Windows.Forms.Button
+    Friend WithEvents btnCalTxFreqResp As System.Windows.Forms.Button
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents btnEepromWrite As System.Windows.Forms.Button
+    Friend WithEvents btnEepromRead As System.Windows.Forms.Button
+    Friend WithEvents lblMSPIDValue As System.Windows.Forms.Label
+    Friend WithEvents lblDSPIDValue As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents btnProgTemplates As System.Windows.Forms.Button
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents TabConfig As System.Windows.Forms.TabPage
+    Friend WithEvents btnSavePDF As System.Windows.Forms.Button
+    Friend WithEvents btnBattVoltage As System.Windows.Forms.Button
+    Friend WithEvents btnSendCmd As System.Windows.Forms.Button
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnCancelCmds As System.Windows.Forms.Button
+    Friend WithEvents btnRunCmdFile As System.Windows.Forms.Button
+    Friend WithEvents txtCmdFile As System.Windows.Forms.TextBox
+    Friend WithEvents btnCmdFile As System.Windows.Forms.Button
+    Friend WithEvents picConfigScreen As System.Windows.Forms.PictureBox
+    Friend WithEvents btnCopyConfigImg As System.Windows.Forms.Button
+    Friend WithEvents btnUpdateLT51 As System.Windows.Forms.Button
+    Friend WithEvents TabDownload As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents lblAutoUpdate As System.Windows.Forms.Label
+    Friend WithEvents btnAutoUpdate As System.Windows.Forms.Button
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents chbProgFreqCalValues As System.Windows.Forms.CheckBox
+    Friend WithEvents btnShowCalValues As System.Windows.Forms.Button
+    Friend WithEvents btnProgramCalValues As System.Windows.Forms.Button
+    Friend WithEvents btnUploadCalValues As System.Windows.Forms.Button
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnUploadDSP As System.Windows.Forms.Button
+    Friend WithEvents optCustom As System.Windows.Forms.RadioButton
+    Friend WithEvents optBF533 As System.Windows.Forms.RadioButton
+    Friend WithEvents btnProgramDSP As System.Windows.Forms.Button
+    Friend WithEvents chbVerifyDSP As System.Windows.Forms.CheckBox
+    Friend WithEvents optBF532 As System.Windows.Forms.RadioButton
+    Friend WithEvents txtDSPCodeFile As System.Windows.Forms.TextBox
+    Friend WithEvents btnSelectDSPCode As System.Windows.Forms.Button
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtMicroCodeFile As System.Windows.Forms.TextBox
+    Friend WithEvents btnResetMicro As System.Windows.Forms.Button
+    Friend WithEvents chbVerifyMicro As System.Windows.Forms.CheckBox
+    Friend WithEvents btnProgramMicro As System.Windows.Forms.Button
+    Friend WithEvents btnSelectMicroCode As System.Windows.Forms.Button
+    Friend WithEvents lblProgramInfo As System.Windows.Forms.Label
+    Friend WithEvents TabUpload As System.Windows.Forms.TabPage
+    Public WithEvents btnNextPage As System.Windows.Forms.Button
+    Public WithEvents btnPrevPage As System.Windows.Forms.Button
+    Friend WithEvents dataSavedTests As System.Windows.Forms.DataGridView
+    Friend WithEvents optTimerDisplay As System.Windows.Forms.RadioButton
+    Friend WithEvents optDateDisplay As System.Windows.Forms.RadioButton
+    Friend WithEvents btnZoomOut As System.Windows.Forms.Button
+    Friend WithEvents btnZoomIn As System.Windows.Forms.Button
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents btnSaveTest As System.Windows.Forms.Button
+    Friend WithEvents btnCopyValues As System.Windows.Forms.Button
+    Friend WithEvents btnEnd As System.Windows.Forms.Button
+    Friend WithEvents btnRight As System.Windows.Forms.Button
+    Friend WithEvents btnLeft As System.Windows.Forms.Button
+    Friend WithEvents btnHome As System.Windows.Forms.Button
+    Friend WithEvents btnCopyImage As System.Windows.Forms.Button
+    Friend WithEvents cbxUpload As System.Windows.Forms.ComboBox
+    Public WithEvents lstSavedTests As System.Windows.Forms.ListBox
+    Friend WithEvents TabCtlOpts As System.Windows.Forms.TabControl
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Public WithEvents lblToolStrip As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents FileStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenRecorderFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 End Class
