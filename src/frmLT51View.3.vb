@@ -256,17 +256,17 @@ Partial Public Class frmLT51View
     Private Sub TabDownload_Enter(sender As Object, e As EventArgs)
     End Sub
 
-    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
         'Terminates the program
         Application.Exit()
     End Sub
 
-    Private Sub AboutToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub AboutToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AboutToolStripMenuItem.Click
         frmAboutBox.OKButton.Visible = True
         frmAboutBox.ShowDialog()
     End Sub
 
-    Private Sub btnZoomIn_Click(sender As Object, e As EventArgs)
+    Private Sub btnZoomIn_Click(sender As Object, e As EventArgs) Handles btnZoomIn.Click
         ' Zooming in only happens while each of the 256 display columns covers more than one
         ' sample. Each zoom level halves the scale, so 4096 results at zoom 2 give 4 samples per
         ' column.
@@ -295,7 +295,7 @@ Partial Public Class frmLT51View
         picLCDScreen.Refresh()
     End Sub
 
-    Private Sub btnZoomOut_Click(sender As Object, e As EventArgs)
+    Private Sub btnZoomOut_Click(sender As Object, e As EventArgs) Handles btnZoomOut.Click
         ' RecZoom never drops below 0.
         If RecZoom > 0 Then
             RecZoom = RecZoom - 1
@@ -323,13 +323,13 @@ Partial Public Class frmLT51View
         picLCDScreen.Refresh()
     End Sub
 
-    Private Sub OpenRecorderFileToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub OpenRecorderFileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpenRecorderFileToolStripMenuItem.Click
         Open_File("LT51 Binary Files (*.bin)|*.bin")
         Read_RecorderFile(CurrentFilename)
     End Sub
 
 
-    Private Sub optDateDisplay_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub optDateDisplay_CheckedChanged(sender As Object, e As EventArgs) Handles optDateDisplay.CheckedChanged
         ' Changing the date display only rebuilds the value list and redraws the graph.
         UpdateGraphValues()
         picLCDScreen.Refresh()

@@ -278,7 +278,7 @@ Partial Public Class frmLT51View
     ''' Steps the result page index down by 10, wrapping below 10 and never going under 2, then
     ''' fetches that page from the unit.
     ''' </summary>
-    Private Sub btnNextPage_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnNextPage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNextPage.Click
         'the +113-10 is used to get past 122 and back to 2 when it's running through the uploads
         If CurrentResultPage < 10 Then
             ' For an index under 10, adding 113 and then subtracting 10 is a net step of +103.
@@ -305,7 +305,7 @@ Partial Public Class frmLT51View
     ''' Steps the result page index up by 10, wrapping past 113, and fetches that page from the
     ''' unit.
     ''' </summary>
-    Private Sub btnPrevPage_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnPrevPage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPrevPage.Click
         CurrentResultPage = CurrentResultPage + 10
         ' For example 108 becomes 118, which wraps to 5. 113 itself does not wrap.
         If CurrentResultPage > 113 Then CurrentResultPage = CurrentResultPage - 113

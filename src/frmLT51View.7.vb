@@ -218,4 +218,130 @@ Partial Public Class frmLT51View
         End Try
     End Sub
 
+    Private Sub picLCDScreen_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picLCDScreen.Paint
+        Try
+            paint_LCDScreen(e.Graphics)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    Private Sub picProgress_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picProgress.Paint
+        UpdateStatus(picProgress, e)
+    End Sub
+
+    ''' <summary>
+    ''' The Upload tab's actions: the unit's screen, then the DMM, graph and recorder lists, whose
+    ''' numbers DMMLIST, GRAPHLIST and RECORDERLIST follow the item order.
+    ''' </summary>
+    Private Sub cbxUpload_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxUpload.SelectedIndexChanged
+        Try
+            If cbxUpload.SelectedIndex = 0 Then
+                TxPCUPLOADSCREENCMD(Me)
+            ElseIf cbxUpload.SelectedIndex > 0 Then
+                TxPCRECALLSAVELISTCMD(Me, CByte(cbxUpload.SelectedIndex - 1))
+                UploadResults(Me)
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Recalls the chosen saved test and takes its record apart: the header (CENTERFREQ_OFS,
+    ''' TXFREQ_OFS, TXLEVEL_OFS, the configs from CONFIG_OFS), then a DMM test's three readings
+    ''' from RESULT_OFS, or a graph's points from RESULT_OFS and its readings from DSPValue_Ofs.
+    ''' </summary>
+    Private Sub lstSavedTests_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstSavedTests.SelectedIndexChanged
+        Try
+            If lstSavedTests.SelectedIndex < 0 Then Exit Sub
+            Selectedtest = lstSavedTests.SelectedIndex + 1
+            TxPCRECALLRESULTCMD(Me, Selectedtest)
+            CenterFreq = BitConverter.ToInt32(RxData, CENTERFREQ_OFS)
+            TxFreq = BitConverter.ToInt32(RxData, TXFREQ_OFS)
+            TxLevel = BitConverter.ToInt16(RxData, TXLEVEL_OFS)
+            Array.Copy(RxData, CONFIG_OFS, ConfigData, 0, NUM_SAVE_CONFIGS)
+            ' The same test TxPCRECALLRESULTCMD makes to choose the record's size.
+            If SavedTestListMeasMode(Selectedtest) And FLASHCOUNT_OFS Then
+                For i As Integer = 0 To 2
+                    DMMMeter(i) = BitConverter.ToInt32(RxData, RESULT_OFS + 4 * i)
+                Next
+                LCDDisplay = LCDDMMDISPLAY
+            Else
+                For i As Integer = 0 To Num_X_Values - 1
+                    GraphData(i) = BitConverter.ToInt16(RxData, RESULT_OFS + 2 * i)
+                Next
+                For i As Integer = 0 To 2
+                    DMMMeter(i) = If(DSPValue_Ofs + 4 * i + 4 <= FLASHCOUNT_OFS + Graph_Space, BitConverter.ToInt32(RxData, DSPValue_Ofs + 4 * i), -1)
+                Next
+                StartFreq = If(CenterFreq > 0, CenterFreq - FreqRes(ConfigData(DECIMATION)) * Num_X_Values / 2, 0)
+                MkrPos = GRAPH_X_OFS + ConfigData(MKR)
+                LCDDisplay = LCDGRAPHDISPLAY
+            End If
+            UpdateGraphValues()
+            picLCDScreen.Refresh()
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    Private Sub lstGraphValues_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstGraphValues.SelectedIndexChanged
+        If lstGraphValues.SelectedIndex < 0 Then Exit Sub
+        MkrPos = GRAPH_X_OFS + lstGraphValues.SelectedIndex
+        picLCDScreen.Refresh()
+    End Sub
+
+    ''' <summary>&lt;&lt;, &lt;, &gt; and &gt;&gt; move the marker to the first, previous, next and last value.</summary>
+    Private Sub btnMarker_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHome.Click, btnLeft.Click, btnRight.Click, btnEnd.Click
+        Dim Index As Integer = MkrPos - GRAPH_X_OFS
+        If sender Is btnHome Then Index = 0
+        If sender Is btnLeft Then Index = Index - 1
+        If sender Is btnRight Then Index = Index + 1
+        If sender Is btnEnd Then Index = lstGraphValues.Items.Count - 1
+        lstGraphValues.SelectedIndex = Math.Max(0, Math.Min(lstGraphValues.Items.Count - 1, Index))
+    End Sub
+
+    Private Sub btnCopyValues_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCopyValues.Click
+        Clipboard.SetText(String.Join(vbCrLf, lstGraphValues.Items.Cast(Of String)()))
+    End Sub
+
+    ''' <summary>Draws the picture's screen into a bitmap through its own paint routine.</summary>
+    Private Function ScreenImage(ByVal pic As PictureBox, ByVal Paint As Action(Of Graphics)) As Bitmap
+        Dim Image As New Bitmap(pic.Width, pic.Height)
+        Using gr As Graphics = Graphics.FromImage(Image)
+            gr.Clear(pic.BackColor)
+            Paint(gr)
+        End Using
+        Return Image
+    End Function
+
+    Private Sub btnCopyImage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCopyImage.Click
+        Clipboard.SetImage(ScreenImage(picLCDScreen, AddressOf paint_LCDScreen))
+    End Sub
+
+    Private Sub btnCopyConfigImg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCopyConfigImg.Click
+        Clipboard.SetImage(ScreenImage(picConfigScreen, AddressOf paint_ConfigScreen))
+    End Sub
+
+    ''' <summary>Writes the values of the test on show, as its drawing lists them, to a CSV file.</summary>
+    Private Sub btnSaveTest_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSaveTest.Click
+        Try
+            Save_File()
+            If CurrentFilename = "" Then Exit Sub
+            TestSaveString = ""
+            ScreenImage(picLCDScreen, AddressOf paint_LCDScreen).Dispose()
+            System.IO.File.WriteAllText(CurrentFilename, TestSaveString)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    Private Sub picConfigScreen_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picConfigScreen.Paint
+        Try
+            paint_ConfigScreen(e.Graphics)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
 End Class

@@ -1227,6 +1227,7 @@ Partial Class frmLT51View
         'cbxUpload
         '
         Me.cbxUpload.FormattingEnabled = True
+        Me.cbxUpload.Items.AddRange(New Object() {"Upload Screen", "Saved DMM Tests", "Saved Graph Tests", "Saved Recorder Tests"})
         Me.cbxUpload.Location = New System.Drawing.Point(20, 30)
         Me.cbxUpload.Name = "cbxUpload"
         Me.cbxUpload.Size = New System.Drawing.Size(221, 21)

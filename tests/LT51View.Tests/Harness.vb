@@ -45,7 +45,11 @@ Public Module Harness
                                                       If TypeOf f Is LT51View.frmPrompt Then Continue For
                                                       Seen.Add(f)
                                                       Dialogs.Add(DialogText(f))
-                                                      If Answer Is Nothing OrElse Not Answer(f) Then Click(f, "")
+                                                      ' Answered after the tick, so that a dialog the answer opens gets its own.
+                                                      Dim Dialog As Form = f
+                                                      w.BeginInvoke(Sub()
+                                                                        If Answer Is Nothing OrElse Not Answer(Dialog) Then Click(Dialog, "")
+                                                                    End Sub)
                                                   Next
                                               End Sub
                      Watcher.Start()
@@ -90,15 +94,27 @@ Public Module Harness
         Return Socat
     End Function
 
+    '''<summary>Ends socat as a user would, so that it removes its port file.</summary>
     Public Sub StopStandIn(ByVal Socat As Process)
-        If Not Socat.HasExited Then Socat.Kill()
+        If Not Socat.HasExited Then Process.Start("kill", Socat.Id.ToString()).WaitForExit()
         Socat.WaitForExit()
-        Thread.Sleep(100)
     End Sub
 
     ''' <summary>The sample state that ships with the stand-in.</summary>
     Public Function SampleState() As String
         Return File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/LT51StandIn/sample.state"))
+    End Function
+
+    ''' <summary>Answers an open or save dialog with this file.</summary>
+    Public Function FileChosen(ByVal FileName As String) As Func(Of Form, Boolean)
+        Return Function(f)
+                   If f.GetType().Name = "MessageBoxForm" Then Return False
+                   Dim Names = AllControls(f).OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("(*.")).ToList()
+                   If Names.Count = 0 Then Return False
+                   Names(0).Text = Path.GetFullPath(FileName)
+                   Click(f, If(f.Text = "Open", "Open", "Save"))
+                   Return True
+               End Function
     End Function
 
     ''' <summary>Chooses COMn in the USB Port box, as the user does.</summary>
@@ -112,3 +128,18 @@ Public Module Harness
              End Sub, Answer)
     End Sub
 End Module
+
+''' <summary>The LT51 stand-in with the sample state, connected on COM7 for a class's tests.</summary>
+Public Class SampleUnit
+    Implements IDisposable
+    Private ReadOnly Socat As Process
+
+    Public Sub New()
+        Socat = StandIn(SampleState(), 7)
+        ChoosePort(7)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        StopStandIn(Socat)
+    End Sub
+End Class

@@ -1,0 +1,43 @@
+Imports System.Diagnostics
+
+Public Class MenuTests
+    <Fact>
+    Public Sub AboutShowsTheProgramsNameAndVersion()
+        Dim Shown As String = ""
+        OnUI(Sub() MainWindow().AboutToolStripMenuItem.PerformClick(),
+             Function(f)
+                 Shown = f.Controls.OfType(Of Label)().Single().Text
+                 Click(f, "OK")
+                 Return True
+             End Function)
+        Assert.Equal("LT51View" & vbNewLine & "Version 1.0.0.0", Shown)
+    End Sub
+
+    Private Shared Function Xdotool(ByVal Arguments As String) As String
+        Dim p = Process.Start(New ProcessStartInfo("xdotool", Arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim Output As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return Output
+    End Function
+
+    <Fact>
+    Public Sub FileExitEndsTheProgram()
+        Dim Before As String() = Xdotool("search --name ^LT51View$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim Program = Process.Start(New ProcessStartInfo("mono", "LT51View.exe") With {.UseShellExecute = False})
+        Try
+            Dim Window As String = Nothing
+            For Tries As Integer = 1 To 100
+                Window = Xdotool("search --name ^LT51View$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Except(Before).FirstOrDefault()
+                If Window IsNot Nothing Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Threading.Thread.Sleep(1000)
+            Xdotool("mousemove --window " & Window & " 30 15 click 1")
+            Threading.Thread.Sleep(500)
+            Xdotool("key Down Down Return")
+            Assert.True(Program.WaitForExit(10000))
+        Finally
+            If Not Program.HasExited Then Program.Kill()
+        End Try
+    End Sub
+End Class

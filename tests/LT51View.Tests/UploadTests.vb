@@ -1,0 +1,87 @@
+Imports LT51View
+
+Public Class UploadTests
+    Implements IClassFixture(Of SampleUnit)
+
+    Private Shared Function W() As frmLT51View
+        Return MainWindow()
+    End Function
+
+    Private Shared Sub ChooseAction(ByVal Action As String)
+        OnUI(Sub()
+                 W().cbxUpload.SelectedIndex = -1
+                 W().cbxUpload.SelectedItem = Action
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EachListShowsTheUnitsSavedTestsWithTheirDates()
+        ChooseAction("Saved DMM Tests")
+        OnUI(Sub() Assert.Equal({"DC/AC Voltage " & vbTab & "15-06-21" & vbTab & "10:30:00"}, W().lstSavedTests.Items.Cast(Of String)().ToArray()))
+        ChooseAction("Saved Graph Tests")
+        OnUI(Sub() Assert.Equal({"Level Noise   " & vbTab & "16-06-21" & vbTab & "11:45:30"}, W().lstSavedTests.Items.Cast(Of String)().ToArray()))
+        ChooseAction("Saved Recorder Tests")
+        OnUI(Sub() Assert.Equal({"17-06-21" & vbTab & "08:00:00"}, W().lstSavedTests.Items.Cast(Of String)().Select(Function(t) t.Substring(t.IndexOf(vbTab) + 1)).ToArray()))
+    End Sub
+
+    <Fact>
+    Public Sub TheUnitsScreenIsUploadedAndDrawn()
+        ChooseAction("Upload Screen")
+        OnUI(Sub()
+                 Assert.Equal(27, Defs.UploadScreenBytes)
+                 Clipboard.Clear()
+                 W().btnCopyImage.PerformClick()
+                 Assert.True(Clipboard.ContainsImage())
+                 Dim Shot As New Bitmap(W().picLCDScreen.Width, W().picLCDScreen.Height)
+                 Defs.paint_LCDScreen(Graphics.FromImage(Shot))
+                 ' The stand-in's screen holds a black box from (40, 120) to (80, 140).
+                 Assert.Equal(Color.Black.ToArgb(), Shot.GetPixel(60, 130).ToArgb())
+                 Assert.Equal(Color.White.ToArgb(), Shot.GetPixel(60, 150).ToArgb())
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ADmmTestIsRecalledAndDrawnWithItsReadings()
+        ChooseAction("Saved DMM Tests")
+        Dim Csv As String = Path.GetFullPath("dmm.csv")
+        OnUI(Sub()
+                 W().lstSavedTests.SelectedIndex = 0
+                 Assert.Equal(Defs.LCDDMMDISPLAY, Defs.LCDDisplay)
+                 Assert.Equal(4850, Defs.DMMMeter(0))
+                 Assert.Equal(&H41, Defs.ConfigData(0))
+                 Assert.Equal(-1000, Defs.TxLevel)
+                 W().btnSaveTest.PerformClick()
+             End Sub, FileChosen(Csv))
+        Dim Saved As String = File.ReadAllText(Csv)
+        Assert.Contains("48.50", Saved)
+        Assert.Contains("TxLevel,-10.00 dBm", Saved)
+    End Sub
+
+    <Fact>
+    Public Sub AGraphTestIsDrawnAndTheMarkerAndValueListMoveTogether()
+        ChooseAction("Saved Graph Tests")
+        OnUI(Sub()
+                 W().lstSavedTests.SelectedIndex = 0
+                 Assert.Equal(Defs.LCDGRAPHDISPLAY, Defs.LCDDisplay)
+                 Assert.Equal(-2000, Defs.GraphData(0))
+                 Assert.Equal(240, W().lstGraphValues.Items.Count)
+                 Assert.Equal("0.000 kHz" & vbTab & "-20.00 dBm", W().lstGraphValues.Items(0))
+                 ' The saved marker is config MKR, 64 points in.
+                 Assert.Equal(24 + 64, Defs.MkrPos)
+                 W().btnRight.PerformClick()
+                 Assert.Equal(65, W().lstGraphValues.SelectedIndex)
+                 Assert.Equal(24 + 65, Defs.MkrPos)
+                 W().btnEnd.PerformClick()
+                 Assert.Equal(24 + 239, Defs.MkrPos)
+                 W().btnRight.PerformClick()
+                 Assert.Equal(24 + 239, Defs.MkrPos)
+                 W().btnHome.PerformClick()
+                 W().btnLeft.PerformClick()
+                 Assert.Equal(24, Defs.MkrPos)
+                 W().lstGraphValues.SelectedIndex = 10
+                 Assert.Equal(34, Defs.MkrPos)
+                 W().btnCopyValues.PerformClick()
+                 Assert.StartsWith("0.000 kHz" & vbTab & "-20.00 dBm" & vbCrLf & "10.000 kHz", Clipboard.GetText())
+             End Sub)
+    End Sub
+End Class
