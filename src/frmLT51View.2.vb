@@ -7,7 +7,7 @@ Partial Public Class frmLT51View
 	Inherits System.Windows.Forms.Form
     Dim VISAinterfaceOpen As Integer
     Dim defrm As Integer
-    Dim vi() As Integer
+    Dim vi(4) As Integer
 
     Dim DataRead As Single
     Dim RelMode As Boolean
@@ -190,7 +190,7 @@ Partial Public Class frmLT51View
     End Sub
 
 
-    Private Sub cbxLT51Cmd_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cbxLT51Cmd_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cbxLT51Cmd.SelectedIndexChanged, btnSendCmd.Click
 
         Try
             If Not (cbxLT51Cmd.Text = "") Then
@@ -222,10 +222,10 @@ Partial Public Class frmLT51View
     End Sub
 
 
-    Private Sub btnLT51Update_clicked(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub btnLT51Update_clicked(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnUpdateLT51.Click
 
         Try
-                SendLT51Cmd("LT51:CONFIG")
+                SendLT51Cmd("CONFIG")
 
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -52,7 +52,7 @@ Partial Public Class frmLT51View
             If OpenFile(CurrentFilename, "O", 2) Then '2=open for writing
                 'Start with first five records
                 'PDF Structure begins with Doc Catalog dictionary object &ends with trailer dictionary to specify where Doc Catalog is
-                pdfText = ""
+                pdfText = "%PDF-1.4" & vbLf
                 offsets(0) = pdfText.Length
                 Print(2, pdfText)
 

@@ -15,11 +15,11 @@ Partial Public Class frmLT51View
     End Function
 
     'Save the Results to PDF document
-    Private Sub btnSavePDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSavePDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSavePDF.Click
         savePDFFile()
     End Sub
 
-    Private Sub btnBattVoltage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBattVoltage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBattVoltage.Click
 
 
         TxPCMEMWRITECMD(Me, &HAC, 0, 0, 0, 0)

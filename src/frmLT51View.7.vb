@@ -344,4 +344,27 @@ Partial Public Class frmLT51View
         End Try
     End Sub
 
+    Private Sub btnCmdFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCmdFile.Click
+        Open_File("LT51 Command Files (*.txt)|*.txt|All Files (*.*)|*.*")
+        txtCmdFile.Text = CurrentFilename
+    End Sub
+
+    ''' <summary>Passes each line of the command file to parseInstrCommand until the end or Cancel.</summary>
+    Private Sub btnRunCmdFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRunCmdFile.Click
+        ComPortCancel = False
+        Try
+            For Each CmdLine As String In System.IO.File.ReadAllLines(txtCmdFile.Text)
+                Application.DoEvents()
+                If ComPortCancel Then Exit For
+                parseInstrCommand(CmdLine)
+            Next
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    Private Sub btnCancelCmds_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancelCmds.Click
+        ComPortCancel = True
+    End Sub
+
 End Class

@@ -29,14 +29,14 @@ Public Module Visa32
         Dim Sent As String = ""
         LastCommand.TryGetValue(vi, Sent)
         If String.Equals(Sent, "*IDN?", StringComparison.OrdinalIgnoreCase) Then
-            params = "VISA stand-in," & Resources(vi) & vbLf
+            params = "VISA stand-in," & Resources(vi)
             Return 0
         End If
         Dim Readings As String() = If(IO.File.Exists(ReadingsFile), IO.File.ReadAllLines(ReadingsFile), New String() {})
         If ReadingsTaken >= Readings.Length Then
             Throw New Exception("VISA: no reading left in " & ReadingsFile & " for " & Sent)
         End If
-        params = Readings(ReadingsTaken) & vbLf
+        params = Readings(ReadingsTaken)
         ReadingsTaken += 1
         Return 0
     End Function
