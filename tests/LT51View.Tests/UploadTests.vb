@@ -4,7 +4,9 @@ Public Class UploadTests
     Implements IClassFixture(Of SampleUnit)
 
     Private Shared Function W() As frmLT51View
-        Return MainWindow()
+        Dim Window = MainWindow()
+        OnUI(Sub() Window.TabCtlOpts.SelectedTab = Window.TabUpload)
+        Return Window
     End Function
 
     Private Shared Sub ChooseAction(ByVal Action As String)
