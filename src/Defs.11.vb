@@ -261,7 +261,7 @@ Partial Module Defs
                         If RxBlkIn(PacketsProcessed) <> TxBlkOut(PacketsProcessed) Then
                             ' Mismatches at block addresses of 512 or below are not reported.
                             If addr > 512 Then
-                                Throw New LT51Exception("Error: &H" & Hex(addr + PacketsProcessed - 1))
+                                Throw New LT51Exception("Error: &H" & Hex(addr + PacketsProcessed))
                             End If
                         End If
                     Next

@@ -253,7 +253,7 @@ Partial Public Class frmLT51View
         End Try
     End Sub
 
-    Private Sub TabDownload_Enter(sender As Object, e As EventArgs)
+    Private Sub TabDownload_Enter(sender As Object, e As EventArgs) Handles TabDownload.Enter
     End Sub
 
     Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click

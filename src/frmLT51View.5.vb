@@ -28,7 +28,7 @@ Partial Public Class frmLT51View
         txtBattVoltage.Text = CStr(Val((CInt(Defs.RxData(33)) + 300) / 100)) & " V"
     End Sub
 
-    Private Sub btnUploadCalValues_Click()
+    Private Sub btnUploadCalValues_Click() Handles btnUploadCalValues.Click
         Dim myAddress As Integer
         Dim txtRxData As String
         Dim Myexception As Exception
@@ -72,7 +72,7 @@ Partial Public Class frmLT51View
 
     End Sub
     'Program the Unit using Calibration Values saved in Cal file
-    Private Sub btnProgramCalValues_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnProgramCalValues_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProgramCalValues.Click
         Dim txtRxData As String
         Dim i As Integer
         Dim myData As Integer

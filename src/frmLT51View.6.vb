@@ -12,7 +12,7 @@ Partial Public Class frmLT51View
     ''' a decoded value. The field layout depends on the hardware revision, and the revision is
     ''' read from the file name, not from the file contents.
     ''' </summary>
-    Private Sub btnShowCalValues_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnShowCalValues_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnShowCalValues.Click
         Dim Line As String, SubStr As String
 
         Try

@@ -367,4 +367,140 @@ Partial Public Class frmLT51View
         ComPortCancel = True
     End Sub
 
+    Private Sub btnSelectMicroCode_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSelectMicroCode.Click
+        Open_File("TI-TXT Files (*.txt)|*.txt|Intel HEX Files (*.hex)|*.hex")
+        txtMicroCodeFile.Text = CurrentFilename
+    End Sub
+
+    Private Sub btnSelectDSPCode_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSelectDSPCode.Click
+        Open_File("DSP Files (*.ldr)|*.ldr|All Files (*.*)|*.*")
+        txtDSPCodeFile.Text = CurrentFilename
+    End Sub
+
+    Private Sub btnProgramMicro_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnProgramMicro.Click
+        Try
+            ProgramMicro()
+        Catch ex As Exception
+            txtInfo.Text = txtInfo.Text & ex.Message
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    Private Sub btnProgramDSP_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnProgramDSP.Click
+        Try
+            ProgramDSP()
+        Catch ex As Exception
+            txtInfo.Text = txtInfo.Text & ex.Message
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>Auto Update: the chosen micro file, then the DSP file.</summary>
+    Private Sub btnAutoUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAutoUpdate.Click
+        Try
+            ProgramMicro()
+            ProgramDSP()
+        Catch ex As Exception
+            txtInfo.Text = txtInfo.Text & ex.Message
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Programs the micro through its bootstrap loader: mass erase, the erased chip's password
+    ''' (32 bytes of FF), then the file's blocks; with Verify ticked the blocks are read back.
+    ''' </summary>
+    Private Sub ProgramMicro()
+        txtInfo.Text = "Programming " & txtMicroCodeFile.Text & vbCrLf
+        openCOMPort(Me)
+        Try
+            If BSLTxRx(Me, BSL_MASSERASE, &HFFFE, 0) <> BSL_ACK Then Throw New LT51Exception("Error:  Cannot erase the micro")
+            For i As Integer = 0 To 31
+                TxBlkOut(i) = &HFF
+            Next
+            TxBlkLen = 32
+            If BSLTxRx(Me, BSL_TXPWORD, &HFFE0, 32) <> BSL_ACK Then Throw New LT51Exception("Error:  Password not accepted")
+            MicroFile(PROGRAM)
+            If chbVerifyMicro.Checked Then
+                txtInfo.Text = txtInfo.Text & "programmed, verifying "
+                MicroFile(VERIFY)
+            End If
+        Finally
+            ProgressPercent = 0
+            SerialPortUSB.Close()
+        End Try
+        txtInfo.Text = txtInfo.Text & "OK" & vbCrLf
+    End Sub
+
+    Private Sub MicroFile(ByVal Action As Byte)
+        If LCase(Microsoft.VisualBasic.Right(txtMicroCodeFile.Text, 4)) = ".hex" Then
+            parseHEXFile(Me, System.IO.File.OpenRead(txtMicroCodeFile.Text), Action, FileLen(txtMicroCodeFile.Text))
+        Else
+            parseTXTFile(Me, txtMicroCodeFile.Text, Action)
+        End If
+    End Sub
+
+    ''' <summary>Reset: loads the micro's program counter with its reset vector.</summary>
+    Private Sub btnResetMicro_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnResetMicro.Click
+        Try
+            openCOMPort(Me)
+            Try
+                If BSLTxRx(Me, BSL_RXBLK, &HFFFE, 2) <> BSL_ACK Then Throw New LT51Exception("Error:  Cannot read the reset vector")
+                If BSLTxRx(Me, BSL_LOADPC, RxBlkIn(0) + RxBlkIn(1) * 256, 0) <> BSL_ACK Then Throw New LT51Exception("Error:  Reset refused")
+            Finally
+                SerialPortUSB.Close()
+            End Try
+            txtInfo.Text = txtInfo.Text & "Micro reset" & vbCrLf
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Programs the DSP code as ProgCalFreqResp programs its table: PROGDSPCMD with the code's
+    ''' length, DSPCODE_ERASED, the code, DSPCODE_PROG; with Verify ticked VERIFYDSPCMD and the code
+    ''' again must be answered with DSPCODE_PROG.
+    ''' </summary>
+    Private Sub ProgramDSP()
+        Dim Code() As Byte = System.IO.File.ReadAllBytes(txtDSPCodeFile.Text)
+        txtInfo.Text = txtInfo.Text & "Programming DSP " & txtDSPCodeFile.Text & vbCrLf
+        SendDSPCode(PROGDSPCMD, Code, "Error:  DSP not programmed")
+        If chbVerifyDSP.Checked Then SendDSPCode(VERIFYDSPCMD, Code, "Error:  DSP code differs from " & txtDSPCodeFile.Text)
+        txtInfo.Text = txtInfo.Text & Str(Code.Length) & " bytes OK" & vbCrLf
+    End Sub
+
+    Private Sub SendDSPCode(ByVal Cmd As Byte, ByVal Code() As Byte, ByVal Failure As String)
+        openCOMPort(Me)
+        Try
+            SerialPortUSB.ReceivedBytesThreshold = 1
+            SerialPortUSB.DiscardInBuffer()
+            DSPEraseOk = False
+            DSPProgOk = False
+            tmrComms.Enabled = False
+            TimerExpired = False
+            tmrComms.Interval = 10000
+            tmrComms.Enabled = True
+            TxData(0) = Cmd
+            TxData(1) = 0
+            BitConverter.GetBytes(Code.Length).CopyTo(TxData, 2)
+            SerialPortUSB.Write(TxData, 0, 6)
+            If Cmd = PROGDSPCMD Then
+                Do
+                    Application.DoEvents()
+                    If TimerExpired Then Throw New LT51Exception(" Timeout: LT51 Response")
+                Loop Until DSPEraseOk
+            End If
+            A51Responds = False
+            SerialPortUSB.Write(Code, 0, Code.Length)
+            Do
+                Application.DoEvents()
+                If TimerExpired Then Throw New LT51Exception(Failure)
+            Loop Until A51Responds
+            If Not DSPProgOk Then Throw New LT51Exception(Failure)
+        Finally
+            tmrComms.Enabled = False
+            SerialPortUSB.Close()
+        End Try
+    End Sub
+
 End Class

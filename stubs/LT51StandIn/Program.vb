@@ -36,7 +36,7 @@
 '   80                      BSL sync -> 90 (BSL_ACK); after it a BSL frame:
 '     80 cmd l1 l2 al ah ll lh [data] ckl ckh   (l1 = 4 + data bytes, checksum as AddChkSum)
 '     10 TXPWORD: 32 bytes matching flash FFE0..FFFF unlock -> 90, else A0 (BSL_NAK)
-'     12 TXBLK: data written to flash from the address (unlocked only) -> 90
+'     12 TXBLK: data programmed into flash from the address, clearing bits only (unlocked only) -> 90
 '     14 RXBLK: -> 80 00 n n, n bytes of flash, checksum;  1E RXID: 16 bytes of flash from 0FF0
 '     16 ERASE (segment of 512), 18 MASSERASE (main flash 1100..FFFF) -> 90
 '     1A LOADPC: the micro runs from the address, the BSL locks -> 90;  21 MEMOFFSET -> 90
@@ -201,9 +201,9 @@ Module Program
             Take(32).CopyTo(RxCal, 0)
             Exit Sub
         End If
+        If Cmd = &H9E Then Send(&HC0)
         Dim Code As Byte() = Take(BitConverter.ToInt32(p, 1))
         If Cmd = &H9E Then
-            Send(&HC0)
             DspCode = Code
             Send(&HC1)
         Else
@@ -212,9 +212,8 @@ Module Program
     End Sub
 
     Private Function FlashByte(ByVal Address As Integer) As Byte
-        Dim Value As Byte = &HFF
-        Flash.TryGetValue(Address, Value)
-        Return Value
+        Dim Value As Byte
+        Return If(Flash.TryGetValue(Address, Value), Value, CByte(&HFF))
     End Function
 
     Private Sub BslFrame()
@@ -245,7 +244,7 @@ Module Program
                     Exit Sub
                 End If
                 For i As Integer = 0 To Data.Length - 1
-                    Flash(Address + i) = Data(i)
+                    Flash(Address + i) = FlashByte(Address + i) And Data(i) ' programming only clears bits
                 Next
                 Send(BSL_ACK)
             Case &H14, &H1E

@@ -109,7 +109,7 @@ Public Module Harness
     Public Function FileChosen(ByVal FileName As String) As Func(Of Form, Boolean)
         Return Function(f)
                    If f.GetType().Name = "MessageBoxForm" Then Return False
-                   Dim Names = AllControls(f).OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("(*.")).ToList()
+                   Dim Names = AllControls(f).OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).ToList()
                    If Names.Count = 0 Then Return False
                    Names(0).Text = Path.GetFullPath(FileName)
                    Click(f, If(f.Text = "Open", "Open", "Save"))
