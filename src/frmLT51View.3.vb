@@ -7,7 +7,7 @@ Partial Public Class frmLT51View
     Public WithEvents picLCDScreen As System.Windows.Forms.PictureBox
     Public WithEvents lstGraphValues As System.Windows.Forms.ListBox
 
-    Private Sub btnCalRxFreqResp_Click(sender As Object, e As EventArgs)
+    Private Sub btnCalRxFreqResp_Click(sender As Object, e As EventArgs) Handles btnCalRxFreqResp.Click
         Dim FreqResp As Byte
         Dim FreqRespBand As Long
         Try
@@ -129,7 +129,7 @@ Partial Public Class frmLT51View
             MsgBox(ex.Message)
         End Try
     End Sub
-    Private Sub btnCalTxFreqResp_Click(sender As Object, e As EventArgs)
+    Private Sub btnCalTxFreqResp_Click(sender As Object, e As EventArgs) Handles btnCalTxFreqResp.Click
         Dim FreqResp As Byte
         Dim FreqRespBand, SweepFreq As Long
 
@@ -335,7 +335,7 @@ Partial Public Class frmLT51View
         picLCDScreen.Refresh()
     End Sub
 
-    Private Sub btnCalibrateFDR_Click(sender As Object, e As EventArgs)
+    Private Sub btnCalibrateFDR_Click(sender As Object, e As EventArgs) Handles btnCalibrateFDR.Click
         'Needs to go and collect baseline values at 50kz - 1.1MHz, and in the QPHASE
         Dim DebugRam, PhaseIndex As Short
         Dim FDRFreq As Long

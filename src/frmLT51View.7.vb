@@ -136,19 +136,25 @@ Partial Public Class frmLT51View
                 Bytes = BitConverter.GetBytes(CenterFreq)
                 TxPCMEMWRITECMD(Me, CONFIGCENTERFREQCMD, Bytes(0), Bytes(1), Bytes(2), Bytes(3))
             Case Else
-                If Parts.Length < 2 Then Throw New LT51Exception("Error:  " & Command & " is not an LT51 command")
-                Dim Slot As Byte = findConfig(Parts(Parts.Length - 2))
+                Dim Slot As Byte
                 Dim Value As Integer
                 Dim Opt As String = Parts(Parts.Length - 1).Trim()
-                If Not IsNumeric(Opt) Then
-                    Value = findConfig(Opt)
-                ElseIf Slot = DECIMATION Then
+                Try
+                    If Parts.Length < 2 Then Throw New LT51Exception("Error:  " & Command & " is not an LT51 command")
+                    Slot = findConfig(Parts(Parts.Length - 2))
+                    If Not IsNumeric(Opt) Then Value = findConfig(Opt)
+                Catch ex As LT51Exception
+                    ' Reported, and nothing is sent: a calibration goes on with its next line.
+                    MsgBox(ex.Message)
+                    Exit Sub
+                End Try
+                If IsNumeric(Opt) AndAlso Slot = DECIMATION Then
                     ' A bandwidth in Hz: the finest resolution whose graph still spans it.
                     Value = 0
                     While Value < MAXDECIMATION AndAlso FreqRes(Value + 1) * Num_X_Values >= Val(Opt)
                         Value = Value + 1
                     End While
-                Else
+                ElseIf IsNumeric(Opt) Then
                     Value = CByte(Val(Opt))
                 End If
                 TxPCMEMWRITECMD(Me, CONFIGSETTINGCMD, Slot, Value, 0, 0)
@@ -500,6 +506,58 @@ Partial Public Class frmLT51View
         Finally
             tmrComms.Enabled = False
             SerialPortUSB.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Model, PCB Rev and Build Opt.: the chosen entry's number is written to its protected byte
+    ''' the way txtPCBRevValue_Leave writes the PCB rev, and its label shows what the unit now holds.
+    ''' </summary>
+    Private Sub cbxFactory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxModel.SelectedIndexChanged, cbxPCBRev.SelectedIndexChanged, cbxOpt.SelectedIndexChanged
+        Dim Box As ComboBox = sender
+        If Box.SelectedIndex < 0 Then Exit Sub
+        Dim Address As Short = If(Box Is cbxModel, E2P_MODEL, If(Box Is cbxPCBRev, E2P_PCBREV, E2P_BUILDOPT))
+        Try
+            TxPCEEPROMCMD(Me, &HA5, 0, 1)
+            TxPCEEPROMCMD(Me, &HA3, Address, Val(Box.Text))
+            TxPCEEPROMCMD(Me, &HA6, 0, 1)
+            TxPCEEPROMCMD(Me, &HA4, Address, 1)
+            If Box Is cbxModel Then lblModelValue.Text = myHex(RxData(0))
+            If Box Is cbxPCBRev Then lblPCBRevValue.Text = VB6.Format(RxData(0), "00")
+            If Box Is cbxOpt Then lblBuildOptValue.Text = myHex(RxData(0))
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>Writes the test templates of every service that has an E2P_TEMPLATES address.</summary>
+    Private Sub btnProgTemplates_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnProgTemplates.Click
+        Try
+            InitialiseTemplates()
+            TxPCEEPROMCMD(Me, &HA5, 0, 1)
+            ProgTemplate(Me, templateADSL2PLUSFreq, templateADSL2PLUSNoise, templateADSL2PLUSRLoss, templateADSL2PLUSLCL, templateADSL2PLUSILoss, templateADSL2PLUSNEXT, templateADSL2PLUSFEXT, E2P_TEMPLATES_ADSL2PLUS)
+            ProgTemplate(Me, templateADSL2Freq, templateADSL2Noise, templateADSL2RLoss, templateADSL2LCL, templateADSL2ILoss, templateADSL2NEXT, templateADSL2FEXT, E2P_TEMPLATES_ADSL2)
+            ProgTemplate(Me, templateADSLFreq, templateADSLNoise, templateADSLRLoss, templateADSLLCL, templateADSLILoss, templateADSLNEXT, templateADSLFEXT, E2P_TEMPLATES_ADSL)
+            ProgTemplate(Me, templateSHDSLFreq, templateSHDSLNoise, templateSHDSLRLoss, templateSHDSLLCL, templateSHDSLILoss, templateSHDSLNEXT, templateSHDSLFEXT, E2P_TEMPLATES_SHDSL)
+            ProgTemplate(Me, templatePOTSFreq, templatePOTSNoise, templatePOTSRLoss, templatePOTSLCL, templatePOTSILoss, templatePOTSNEXT, templatePOTSFEXT, E2P_TEMPLATES_POTS)
+            TxPCEEPROMCMD(Me, &HA6, 0, 1)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>Clear RX Cal and Clear TX Cal: the clearing steps the two calibrations begin with.</summary>
+    Private Sub btnClearCal_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClearRxCal.Click, btnClearTxCal.Click
+        Dim Rx As Boolean = sender Is btnClearRxCal
+        Try
+            txtDebugRAM.Text = "Clearing Calibration values....." + vbNewLine
+            For FreqResp As Integer = 0 To 31
+                If Rx Then CalRxFreqResponse(FreqResp) = 0 Else CalTxFreqResponse(FreqResp) = 64
+            Next
+            ProgCalFreqResp(Me, If(Rx, RXCAL, TXCAL))
+            printDebugRAM("Finished" + vbNewLine)
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 

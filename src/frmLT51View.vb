@@ -26,7 +26,7 @@ Partial Public Class frmLT51View
     Friend WithEvents txtEepromAddress As System.Windows.Forms.TextBox
     Friend WithEvents txtPCBRevValue As System.Windows.Forms.TextBox
 
-    Private Sub lstSymbols_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub lstSymbols_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstSymbols.SelectedIndexChanged
 
         Dim TheSymbol As String
         Dim Symbol_StartPage As Byte
@@ -91,7 +91,7 @@ Partial Public Class frmLT51View
             MsgBox(exc.Message)
         End Try
     End Sub
-    Private Sub optSortAddress_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub optSortAddress_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optSortAddress.CheckedChanged
         Dim CurrentListItem As String
         Dim TheSymbolName As String
         Try
@@ -131,7 +131,7 @@ Partial Public Class frmLT51View
         End Try
     End Sub
 
-    Private Sub optSortName_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub optSortName_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optSortName.CheckedChanged
         Dim CurrentListItem As String
         Dim TheSymbolName As String
         Try
@@ -166,7 +166,7 @@ Partial Public Class frmLT51View
         End Try
     End Sub
 
-    Private Sub txtPCBRevValue_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtPCBRevValue_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPCBRevValue.Leave
         ' PCBRev change
         Try
             ' &HA5 and &HA6 bracket every write to the protected area; the write must sit between
@@ -184,7 +184,7 @@ Partial Public Class frmLT51View
         End Try
     End Sub
 
-    Private Sub txtSerialNoValue_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txtSerialNoValue_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSerialNoValue.Leave
         ' write Serial No to EEPROM first
         Dim WriteData As Byte
         Try
@@ -215,7 +215,7 @@ Partial Public Class frmLT51View
         End Try
     End Sub
 
-    Private Sub cmdRead_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdRead_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnEepromRead.Click
         ' read eeprom at address and display results
         Try
             TxPCEEPROMCMD(Me, &HA4, Val("&h" & txtEepromAddress.Text), 1)
@@ -226,7 +226,7 @@ Partial Public Class frmLT51View
         End Try
     End Sub
 
-    Private Sub cmdWrite_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmdWrite_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnEepromWrite.Click
         ' write to eeprom at address
         Try
             ' 6144 is &H1800, where the protected area starts; the model, PCB Rev, build options
@@ -250,7 +250,7 @@ Partial Public Class frmLT51View
         End Try
     End Sub
 
-    Private Sub btnResetLT51_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnResetLT51_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnResetLT51.Click
         ' need to lock out serial shell, PCB Rev is in protected area
         Try
             TxPCEEPROMCMD(Me, &HA5, 0, 1)
@@ -268,7 +268,7 @@ Partial Public Class frmLT51View
         End Try
     End Sub
 
-    Private Sub TabFactory_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TabFactory_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabFactory.Enter
         Try
             frmPrompt.lblPrompt.Text = "Retrieving Factory settings from LT51...."
             frmPrompt.Text = "LT51View Factory Settings"

@@ -3,7 +3,15 @@
 Namespace Global.Microsoft.VisualBasic.Compatibility.VB6
 
     Public Module Support
+        ''' <summary>
+        ''' As VB6 did, a string that holds a number is formatted as that number, and any other
+        ''' string is given back as it is.
+        ''' </summary>
         Public Function Format(ByVal Expression As Object, Optional ByVal Style As String = "") As String
+            If TypeOf Expression Is String Then
+                If Not IsNumeric(Expression) Then Return CStr(Expression)
+                Expression = CDbl(Expression)
+            End If
             Return Strings.Format(Expression, Style)
         End Function
     End Module

@@ -1,7 +1,8 @@
 ' Stand-in for the VISA instrument library (visa32), which is not on this machine and whose bench
 ' instruments are devices. It keeps the members LT51View calls. *IDN? is answered with an identity
 ' naming the resource; every other query is answered with the next line of the readings file
-' (visa-readings.txt in the working folder), which the person running the program writes.
+' (visa-readings.txt in the working folder), which the person running the program writes; a file
+' written anew is read from its first line.
 Public Module Visa32
     Public Const ReadingsFile As String = "visa-readings.txt"
 
@@ -9,6 +10,7 @@ Public Module Visa32
     Private ReadOnly LastCommand As New Dictionary(Of Integer, String)
     Private NextSession As Integer = 1
     Private ReadingsTaken As Integer
+    Private ReadingsWritten As Date
 
     Public Function viOpenDefaultRM(ByRef sesn As Integer) As Integer
         sesn = NewSession("RM")
@@ -33,6 +35,11 @@ Public Module Visa32
             Return 0
         End If
         Dim Readings As String() = If(IO.File.Exists(ReadingsFile), IO.File.ReadAllLines(ReadingsFile), New String() {})
+        ' A file written anew is read from its first line.
+        If IO.File.GetLastWriteTimeUtc(ReadingsFile) <> ReadingsWritten Then
+            ReadingsWritten = IO.File.GetLastWriteTimeUtc(ReadingsFile)
+            ReadingsTaken = 0
+        End If
         If ReadingsTaken >= Readings.Length Then
             Throw New Exception("VISA: no reading left in " & ReadingsFile & " for " & Sent)
         End If

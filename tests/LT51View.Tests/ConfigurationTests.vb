@@ -4,9 +4,7 @@ Public Class ConfigurationTests
     Implements IClassFixture(Of SampleUnit)
 
     Private Shared Function W() As frmLT51View
-        Dim Window = MainWindow()
-        OnUI(Sub() Window.TabCtlOpts.SelectedTab = Window.TabConfig)
-        Return Window
+        Return OnTab(Function(f) f.TabConfig)
     End Function
 
     Private Shared Sub SendCmd(ByVal Command As String)

@@ -4,9 +4,7 @@ Public Class DownloadTests
     Implements IClassFixture(Of SampleUnit)
 
     Private Shared Function W() As frmLT51View
-        Dim Window = MainWindow()
-        OnUI(Sub() Window.TabCtlOpts.SelectedTab = Window.TabDownload)
-        Return Window
+        Return OnTab(Function(f) f.TabDownload)
     End Function
 
     Private Shared Sub ProgramMicro(ByVal FileName As String, ByVal Verify As Boolean)

@@ -105,6 +105,13 @@ Public Module Harness
         Return File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/LT51StandIn/sample.state"))
     End Function
 
+    ''' <summary>Brings this tab to the front, as a user's click does, so that its buttons work.</summary>
+    Public Function OnTab(ByVal Tab As Func(Of LT51View.frmLT51View, TabPage)) As LT51View.frmLT51View
+        Dim Window = MainWindow()
+        OnUI(Sub() Window.TabCtlOpts.SelectedTab = Tab(Window))
+        Return Window
+    End Function
+
     ''' <summary>Answers an open or save dialog with this file.</summary>
     Public Function FileChosen(ByVal FileName As String) As Func(Of Form, Boolean)
         Return Function(f)

@@ -19,8 +19,7 @@ Public Class RecorderFileTests
 
     <Fact>
     Public Sub ARecorderFileOpensZoomsAndSwitchesBetweenDateAndTimer()
-        Dim w = MainWindow()
-        OnUI(Sub() w.TabCtlOpts.SelectedTab = w.TabUpload)
+        Dim w = OnTab(Function(f) f.TabUpload)
         OnUI(Sub() w.OpenRecorderFileToolStripMenuItem.PerformClick(), FileChosen(RecorderFile("rec.bin", 1024, 1024)))
         OnUI(Sub()
                  Assert.Equal(Defs.LCDRECORDERDISPLAY, Defs.LCDDisplay)

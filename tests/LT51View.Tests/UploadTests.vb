@@ -4,9 +4,7 @@ Public Class UploadTests
     Implements IClassFixture(Of SampleUnit)
 
     Private Shared Function W() As frmLT51View
-        Dim Window = MainWindow()
-        OnUI(Sub() Window.TabCtlOpts.SelectedTab = Window.TabUpload)
-        Return Window
+        Return OnTab(Function(f) f.TabUpload)
     End Function
 
     Private Shared Sub ChooseAction(ByVal Action As String)

@@ -1,0 +1,136 @@
+Imports LT51View
+
+''' <summary>
+''' Each test has a fresh sample unit and the RAM symbol listing, and enters the Factory tab.
+''' </summary>
+Public Class FactoryTests
+    Implements IDisposable
+
+    Private Const Listing As String = "c:\a51\code\MSP430\a51.lst"
+    Private ReadOnly Socat As Diagnostics.Process
+
+    Public Sub New()
+        File.WriteAllLines(Listing, {
+            "    0210         .bss      004 Counter",
+            "    0200         .data      008 Buffer",
+            "    0300         .text      010 Main"})
+        Socat = StandIn(SampleState(), 7)
+        ChoosePort(7)
+        Dim Window = MainWindow()
+        OnUI(Sub()
+                 Window.TabCtlOpts.SelectedTab = Window.TabUpload
+                 Window.TabCtlOpts.Focus()
+                 Window.TabCtlOpts.SelectedTab = Window.TabFactory
+             End Sub)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        StopStandIn(Socat)
+        File.Delete(Listing)
+    End Sub
+
+    Private Shared Function FactoryTab() As frmLT51View
+        Return MainWindow()
+    End Function
+
+    Private Shared Function Eeprom(ByVal Address As String) As String
+        Dim Value As String = ""
+        OnUI(Sub()
+                 FactoryTab().txtEepromAddress.Text = Address
+                 FactoryTab().btnEepromRead.PerformClick()
+                 Value = FactoryTab().lblEepromValue.Text
+             End Sub)
+        Return Value
+    End Function
+
+    <Fact>
+    Public Sub EnteringTheTabShowsTheFactorySettingsAndSymbolsSortBothWaysAndShowTheirBytes()
+        Dim w = FactoryTab()
+        OnUI(Sub()
+                 Assert.Equal({"00", "41", "03", "01234"}, {w.lblModelValue.Text, w.lblPCBRevValue.Text, w.lblBuildOptValue.Text, w.lblSerialNoValue.Text})
+                 Assert.Equal({"0200  008  Buffer", "0210  004  Counter"}, w.lstSymbols.Items.Cast(Of String)().ToArray())
+                 w.txtDebugRAM.Text = ""
+                 w.lstSymbols.SelectedIndex = 1
+                 Assert.StartsWith("0210  004  Counter :" & vbNewLine & "00004321 ", w.txtDebugRAM.Text)
+                 w.optSortName.Checked = True
+                 Assert.Equal({"Buffer  0200  008", "Counter  0210  004"}, w.lstSymbols.Items.Cast(Of String)().ToArray())
+                 w.lstSymbols.SelectedIndex = 0
+                 Assert.StartsWith("Buffer  0200  008 :" & vbNewLine & "12 " & vbNewLine & "34 56 78 9A BC DE F0 ", w.txtDebugRAM.Text)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewSerialNumberPcbRevAndModelAreWrittenAndReadBack()
+        Dim w = FactoryTab()
+        OnUI(Sub()
+                 w.txtSerialNoValue.Focus()
+                 w.txtSerialNoValue.Text = "4321"
+                 w.txtPCBRevValue.Focus()
+                 Assert.Equal("04321", w.lblSerialNoValue.Text)
+                 w.txtPCBRevValue.Text = "33"
+                 w.txtSerialNoValue.Focus()
+                 w.cbxOpt.SelectedItem = "2 - AD5444/AD9649"
+                 Assert.Equal("02", w.lblBuildOptValue.Text)
+                 w.cbxPCBRev.SelectedItem = "72 - Rev7-PLC,50-75-600+RFL"
+                 Assert.Equal("72", w.lblPCBRevValue.Text)
+             End Sub)
+        Assert.Equal("E1", Eeprom("1803"))
+        Assert.Equal("48", Eeprom("1801")) ' 72, written as a decimal byte
+    End Sub
+
+    <Fact>
+    Public Sub EepromBytesAreWrittenOutsideAndOnlyAfterYesInsideTheProtectedArea()
+        Dim Write = Sub(Address As String, Value As String, Answer As String)
+                        OnUI(Sub()
+                                 FactoryTab().txtEepromAddress.Text = Address
+                                 FactoryTab().txtEepromValue.Text = Value
+                                 FactoryTab().btnEepromWrite.PerformClick()
+                             End Sub, Function(f)
+                                          Click(f, Answer)
+                                          Return True
+                                      End Function)
+                    End Sub
+        Write("0100", "171", "")
+        Assert.Equal("AB", Eeprom("0100"))
+        Write("1810", "66", "No")
+        Assert.Equal("0", Eeprom("1810"))
+        Write("1810", "66", "Yes")
+        Assert.Equal("42", Eeprom("1810"))
+        OnUI(Sub() FactoryTab().btnResetLT51.PerformClick())
+        Assert.Equal("FF", Eeprom("183C"))
+    End Sub
+
+    <Fact>
+    Public Sub TemplatesLandFrom1A00()
+        OnUI(Sub() FactoryTab().btnProgTemplates.PerformClick())
+        ' ADSL2+: frequency points 0 and 80 kHz / 10 kHz, then its noise limit 63.
+        Assert.Equal({"0", "8", "3F"}, {Eeprom("1A00"), Eeprom("1A01"), Eeprom("1A08")})
+        ' POTS, the last service with a template address, at 1B80: its noise limit 60.
+        Assert.Equal("3C", Eeprom("1B88"))
+    End Sub
+
+    <Fact>
+    Public Sub ClearingAndTheThreeCalibrationsRunToFinishedAndStoreWhatTheyComputed()
+        OnUI(Sub() FactoryTab().btnClearRxCal.PerformClick())
+        OnUI(Sub() Assert.EndsWith("Finished" & vbNewLine, FactoryTab().txtDebugRAM.Text))
+        OnUI(Sub() FactoryTab().btnClearTxCal.PerformClick())
+        Assert.Equal({"40", "40"}, {Eeprom("1940"), Eeprom("195F")})
+
+        Dialogs.Clear()
+        OnUI(Sub() FactoryTab().btnCalRxFreqResp.PerformClick())
+        Assert.Equal("FINISHED: RX Frequency Response Calibration", Dialogs.Last())
+
+        ' The 34410A reads 27.15 dB at 10 kHz, then 0.04 dB less at each band.
+        File.WriteAllLines("visa-readings.txt", Enumerable.Range(0, 30).Select(Function(k) (27.15 - 0.04 * k).ToString("0.00", Globalization.CultureInfo.InvariantCulture)))
+        Dialogs.Clear()
+        OnUI(Sub() FactoryTab().btnCalTxFreqResp.PerformClick())
+        Assert.Equal("FINISHED: Tx Frequency Response Calibration", Dialogs.Last())
+        ' Band k is 64 - k; band 29 is extrapolated from the 30 MHz reading: 36 + CSByte(-1.64).
+        Assert.Equal({"40", "3F", "24", "22"}, {Eeprom("1940"), Eeprom("1941"), Eeprom("195C"), Eeprom("195D")})
+
+        OnUI(Sub() FactoryTab().btnCalibrateFDR.PerformClick())
+        OnUI(Sub() Assert.EndsWith("Finished" & vbNewLine, FactoryTab().txtDebugRAM.Text))
+        Assert.Equal(Hex(Defs.FDRBaseLine(0) And &HFF), Eeprom("1CB0"))
+        Assert.Equal(Hex(Defs.FDRBaseLine(420) And &HFF), Eeprom("1E58"))
+    End Sub
+End Class
