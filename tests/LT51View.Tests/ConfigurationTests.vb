@@ -57,7 +57,7 @@ Public Class ConfigurationTests
     Public Sub ACommandFilePrintsItsTableThroughTheUnitAndTheInstruments()
         File.WriteAllLines("visa-readings.txt", {"10.2", "10.6"})
         File.WriteAllLines("run.txt", {"CONNECT:INSTR0,USB0::2391::1543::MY47004761::0::INSTR", "PRINT:TEXT:Level",
-            "LT51:HOOK:OFFHOOK", "PRINT:VALUE:HOOK", "LT51:READ1:0.5", "RELMODE:OFF", "INSTR0:READ?:9.5:10.5",
+            "RELMODE:OFF", "LT51:HOOK:OFFHOOK", "PRINT:VALUE:HOOK", "LT51:READ1:0.5", "INSTR0:READ?:9.5:10.5",
             "RELMODE:ON", "INSTR0:READ?:0.5", "DELAY:100", "RELMODE:OFF", "PRINT:NEWLINE"})
         OnUI(Sub()
                  W().txtDebug.Text = ""

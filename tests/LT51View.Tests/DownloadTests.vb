@@ -67,5 +67,11 @@ Public Class DownloadTests
         OnUI(Sub() W().btnProgramCalValues.PerformClick(), FileChosen("new.cal"))
         OnUI(Sub() W().btnUploadCalValues.PerformClick(), FileChosen("again.cal"))
         Assert.Equal("7E" & Cal.Substring(2), File.ReadAllText("again.cal"))
+        Dim Factory = OnTab(Function(f) f.TabFactory)
+        OnUI(Sub()
+                 Factory.txtEepromAddress.Text = "1900"
+                 Factory.btnEepromRead.PerformClick()
+                 Assert.Equal("7E", Factory.lblEepromValue.Text)
+             End Sub)
     End Sub
 End Class

@@ -73,6 +73,8 @@ Public Class FactoryTests
                  Assert.Equal("02", w.lblBuildOptValue.Text)
                  w.cbxPCBRev.SelectedItem = "72 - Rev7-PLC,50-75-600+RFL"
                  Assert.Equal("72", w.lblPCBRevValue.Text)
+                 ' Leaves the serial box now, so that no later focus change writes it to another unit.
+                 w.txtEepromAddress.Focus()
              End Sub)
         Assert.Equal("E1", Eeprom("1803"))
         Assert.Equal("48", Eeprom("1801")) ' 72, written as a decimal byte
