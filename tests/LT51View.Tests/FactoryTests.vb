@@ -10,10 +10,7 @@ Public Class FactoryTests
     Private ReadOnly Socat As Diagnostics.Process
 
     Public Sub New()
-        File.WriteAllLines(Listing, {
-            "    0210         .bss      004 Counter",
-            "    0200         .data      008 Buffer",
-            "    0300         .text      010 Main"})
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/LT51StandIn/a51.lst"), Listing, True)
         Socat = StandIn(SampleState(), 7)
         ChoosePort(7)
         Dim Window = MainWindow()
@@ -48,13 +45,13 @@ Public Class FactoryTests
         Dim w = FactoryTab()
         OnUI(Sub()
                  Assert.Equal({"00", "41", "03", "01234"}, {w.lblModelValue.Text, w.lblPCBRevValue.Text, w.lblBuildOptValue.Text, w.lblSerialNoValue.Text})
-                 Assert.Equal({"0200  008  Buffer", "0210  004  Counter"}, w.lstSymbols.Items.Cast(Of String)().ToArray())
+                 Assert.Equal({"0200  008  Buffer", "0210  004  Counter", "0214  002  Battery"}, w.lstSymbols.Items.Cast(Of String)().ToArray())
                  w.txtDebugRAM.Text = ""
                  w.lstSymbols.SelectedIndex = 1
                  Assert.StartsWith("0210  004  Counter :" & vbNewLine & "00004321 ", w.txtDebugRAM.Text)
                  w.optSortName.Checked = True
-                 Assert.Equal({"Buffer  0200  008", "Counter  0210  004"}, w.lstSymbols.Items.Cast(Of String)().ToArray())
-                 w.lstSymbols.SelectedIndex = 0
+                 Assert.Equal({"Battery  0214  002", "Buffer  0200  008", "Counter  0210  004"}, w.lstSymbols.Items.Cast(Of String)().ToArray())
+                 w.lstSymbols.SelectedIndex = 1
                  Assert.StartsWith("Buffer  0200  008 :" & vbNewLine & "12 " & vbNewLine & "34 56 78 9A BC DE F0 ", w.txtDebugRAM.Text)
              End Sub)
     End Sub
