@@ -383,29 +383,11 @@ Partial Public Class frmLT51View
         txtDSPCodeFile.Text = CurrentFilename
     End Sub
 
-    Private Sub btnProgramMicro_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnProgramMicro.Click
+    ''' <summary>The two Program buttons, and Auto Update: the chosen micro file, then the DSP file.</summary>
+    Private Sub btnProgram_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnProgramMicro.Click, btnProgramDSP.Click, btnAutoUpdate.Click
         Try
-            ProgramMicro()
-        Catch ex As Exception
-            txtInfo.Text = txtInfo.Text & ex.Message
-            MsgBox(ex.Message)
-        End Try
-    End Sub
-
-    Private Sub btnProgramDSP_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnProgramDSP.Click
-        Try
-            ProgramDSP()
-        Catch ex As Exception
-            txtInfo.Text = txtInfo.Text & ex.Message
-            MsgBox(ex.Message)
-        End Try
-    End Sub
-
-    ''' <summary>Auto Update: the chosen micro file, then the DSP file.</summary>
-    Private Sub btnAutoUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAutoUpdate.Click
-        Try
-            ProgramMicro()
-            ProgramDSP()
+            If sender IsNot btnProgramDSP Then ProgramMicro()
+            If sender IsNot btnProgramMicro Then ProgramDSP()
         Catch ex As Exception
             txtInfo.Text = txtInfo.Text & ex.Message
             MsgBox(ex.Message)
