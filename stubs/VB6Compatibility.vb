@@ -37,10 +37,6 @@ Namespace Global.Microsoft.VisualBasic.Compatibility.VB6
                 Text = Strings.Left(If(NewValue, "") & Space(MaxChars), MaxChars)
             End Set
         End Property
-
-        Public Overrides Function ToString() As String
-            Return Text
-        End Function
     End Class
 
 End Namespace

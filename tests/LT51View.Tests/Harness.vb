@@ -13,6 +13,8 @@ Public Module Harness
     Public Function MainWindow() As LT51View.frmLT51View
         SyncLock Dialogs
             If Window Is Nothing Then
+                ' Mono's file dialogs open on the Desktop folder and stop with a warning where it is missing.
+                Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Desktop"))
                 Dim UiThread As New Thread(Sub() LT51View.My.MyProject.Application.Run(New String() {}))
                 UiThread.SetApartmentState(ApartmentState.STA)
                 UiThread.IsBackground = True
@@ -38,13 +40,15 @@ Public Module Harness
         Dim w As LT51View.frmLT51View = MainWindow()
         w.Invoke(Sub()
                      Dim Watcher As New System.Windows.Forms.Timer With {.Interval = 100}
-                     Dim Seen As New HashSet(Of Form)
+                     Dim Seen As New Dictionary(Of Form, Integer)
                      AddHandler Watcher.Tick, Sub()
                                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                                      If f Is w OrElse Not f.Visible OrElse Seen.Contains(f) Then Continue For
-                                                      If TypeOf f Is LT51View.frmPrompt Then Continue For
-                                                      Seen.Add(f)
-                                                      Dialogs.Add(DialogText(f))
+                                                      If f Is w OrElse Not f.Visible OrElse TypeOf f Is LT51View.frmPrompt Then Continue For
+                                                      If Not Seen.ContainsKey(f) Then Dialogs.Add(DialogText(f))
+                                                      Seen(f) = If(Seen.ContainsKey(f), Seen(f) + 1, 0)
+                                                      ' Answered once it has settled, and again while it stays open (a dialog
+                                                      ' still loading can miss the first click).
+                                                      If Seen(f) Mod 20 <> 2 Then Continue For
                                                       ' Answered after the tick, so that a dialog the answer opens gets its own.
                                                       Dim Dialog As Form = f
                                                       w.BeginInvoke(Sub()
