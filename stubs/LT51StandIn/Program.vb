@@ -13,7 +13,10 @@
 '     A5 / A6        unprotect / protect the area from 1800 -> BB
 '     A7 RECALLSAVELIST list          -> count, then per test 33 bytes: page, mode, parameter,
 '                                        14 zero bytes, date (8), time (8); padded to 310 bytes
-'                                        (221 for list 2, the recorder list)
+'                                        (221 for list 2, the recorder list). A list of more than
+'                                        120 tests sends its first 10 and is kept: until another
+'                                        list is asked for, 2 and above ask for the 10 tests from
+'                                        that position (1-based) on, their number first
 '     A8 RECALLRESULT 0 0 page kind   -> the saved record of that page, 96 bytes (kind 0, DMM)
 '                                        or 64 + graph space (kind 1: 512 for 240 points, else 480)
 '     A9 MSPREV      0 0 n            -> micro revision (16 characters), DSP revision (16)
@@ -65,6 +68,7 @@ Module Program
     Private ReadOnly Tests As New List(Of String())
     Private ReadOnly Records As New Dictionary(Of Integer, Byte())
     Private Unprotected, BslSynced, BslUnlocked As Boolean
+    Private PagedList As Integer = -1 ' the list of more than 120 tests last sent, whose pages follow
     Private MemOffset As Integer
 
     Private Input As Stream, Output As Stream
@@ -139,16 +143,19 @@ Module Program
                 Unprotected = (Cmd = &HA5)
                 Send(ACK)
             Case &HA7
-                Dim List As Integer = Math.Min(CInt(p(0)), 2)
+                Dim Paging As Boolean = PagedList >= 0 AndAlso p(0) >= 2
+                If Not Paging Then PagedList = Math.Min(CInt(p(0)), 2)
+                Dim InList = Tests.Where(Function(x) Val(x(0)) = PagedList).ToList()
                 Dim Reply As New List(Of Byte)
-                For Each t In Tests.Where(Function(x) Val(x(0)) = List)
+                For Each t In InList.Skip(If(Paging, p(0) - 1, 0)).Take(If(Paging OrElse InList.Count > 120, 10, InList.Count))
                     Reply.AddRange({CByte(t(1)), CByte("&H" & t(2)), CByte("&H" & t(3))})
                     Reply.AddRange(New Byte(13) {})
                     Reply.AddRange(Padded(Text.Encoding.ASCII.GetBytes(t(4)), 8))
                     Reply.AddRange(Padded(Text.Encoding.ASCII.GetBytes(t(5)), 8))
                 Next
-                Reply.Insert(0, CByte(Reply.Count \ 33))
-                Send(Padded(Reply, If(List = 2, 221, 310)))
+                Reply.Insert(0, CByte(If(Paging, Reply.Count \ 33, InList.Count)))
+                Send(Padded(Reply, Math.Max(Reply.Count, If(PagedList = 2, 221, 310))))
+                If InList.Count <= 120 Then PagedList = -1
             Case &HA8
                 Dim Record As Byte() = Nothing
                 If Not Records.TryGetValue(p(2), Record) Then Record = {}

@@ -85,3 +85,35 @@ Public Class UploadTests
              End Sub)
     End Sub
 End Class
+
+''' <summary>A unit holding more than 120 saved DMM tests, on COM7 for this class alone.</summary>
+Public Class LongListTests
+    <Fact>
+    Public Sub ALongListIsShownTenAtATimeAndThePageButtonsStepThroughIt()
+        ' With the sample's own DMM test first, test n stands at position n + 1 of 131.
+        Dim Saved = Enumerable.Range(1, 130).Select(Function(n) String.Format("test 0 {0} 41 00 01-01-21 00:{1:00}:{2:00}", n, n \ 60, n Mod 60))
+        Dim Socat = StandIn(SampleState() & String.Join(vbLf, Saved) & vbLf, 7)
+        Try
+            ChoosePort(7)
+            Dim W = OnTab(Function(f) f.TabUpload)
+            Dim Times As Func(Of String()) = Function() W.lstSavedTests.Items.Cast(Of String)().Select(Function(t) t.Substring(t.LastIndexOf(vbTab) + 1)).ToArray()
+            OnUI(Sub()
+                     W.cbxUpload.SelectedIndex = -1
+                     W.cbxUpload.SelectedItem = "Saved DMM Tests"
+                     Assert.Equal({"10:30:00", "00:00:01", "00:00:02", "00:00:03", "00:00:04", "00:00:05", "00:00:06", "00:00:07", "00:00:08", "00:00:09"}, Times())
+                     Assert.True(W.btnNextPage.Visible AndAlso W.btnPrevPage.Visible)
+                     ' The first page is 131 - 120 = 11; Next steps it down 10 and no lower than 2.
+                     W.btnNextPage.PerformClick()
+                     Assert.Equal("00:00:01", Times()(0))
+                     W.btnPrevPage.PerformClick()
+                     Assert.Equal("00:00:11", Times()(0))
+                     W.btnNextPage.PerformClick()
+                     W.btnNextPage.PerformClick()
+                     ' Below 10 Next wraps up to 2 + 103 = 105.
+                     Assert.Equal({"00:01:44", "00:01:53"}, {Times()(0), Times()(9)})
+                 End Sub)
+        Finally
+            StopStandIn(Socat)
+        End Try
+    End Sub
+End Class
