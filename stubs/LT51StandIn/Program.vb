@@ -12,10 +12,10 @@
 '     A4 EEPROMREAD  hi lo n          -> n bytes of EEPROM
 '     A5 / A6        unprotect / protect the area from 1800 -> BB
 '     A7 RECALLSAVELIST list          -> count, then per test 33 bytes: page, mode, parameter,
-'                                        14 zero bytes, date (8), time (8); padded to 310 bytes
-'                                        (221 for list 2, the recorder list). A list of more than
-'                                        120 tests sends its first 10 and is kept: until another
-'                                        list is asked for, 2 and above ask for the 10 tests from
+'                                        14 zero bytes, date (8), time (8); padded to at least 310
+'                                        bytes (221 for list 2, the recorder list). A list of more
+'                                        than 120 tests sends its first 10 and is kept: until list 0
+'                                        or 1 is asked for, 2 and above ask for the 10 tests from
 '                                        that position (1-based) on, their number first
 '     A8 RECALLRESULT 0 0 page kind   -> the saved record of that page, 96 bytes (kind 0, DMM)
 '                                        or 64 + graph space (kind 1: 512 for 240 points, else 480)
