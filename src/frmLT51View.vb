@@ -268,7 +268,13 @@ Partial Public Class frmLT51View
         End Try
     End Sub
 
-    Private Sub TabFactory_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabFactory.Enter
+    ' Under Mono a TabPage raises Enter on every focus move inside it, so the entry routine runs
+    ' when the tab control selects the Factory tab.
+    Private Sub TabCtlOpts_Selected(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlEventArgs) Handles TabCtlOpts.Selected
+        If e.TabPage Is TabFactory Then TabFactory_Enter(sender, e)
+    End Sub
+
+    Private Sub TabFactory_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             frmPrompt.lblPrompt.Text = "Retrieving Factory settings from LT51...."
             frmPrompt.Text = "LT51View Factory Settings"

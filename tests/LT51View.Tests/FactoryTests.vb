@@ -16,7 +16,6 @@ Public Class FactoryTests
         Dim Window = MainWindow()
         OnUI(Sub()
                  Window.TabCtlOpts.SelectedTab = Window.TabUpload
-                 Window.TabCtlOpts.Focus()
                  Window.TabCtlOpts.SelectedTab = Window.TabFactory
              End Sub)
     End Sub
@@ -49,9 +48,12 @@ Public Class FactoryTests
                  w.txtDebugRAM.Text = ""
                  w.lstSymbols.SelectedIndex = 1
                  Assert.StartsWith("0210  004  Counter :" & vbNewLine & "00004321 ", w.txtDebugRAM.Text)
+                 ' Focus moves as a click moves it; the name order stays while a symbol is chosen.
+                 w.optSortName.Focus()
                  w.optSortName.Checked = True
-                 Assert.Equal({"Battery  0214  002", "Buffer  0200  008", "Counter  0210  004"}, w.lstSymbols.Items.Cast(Of String)().ToArray())
+                 w.lstSymbols.Focus()
                  w.lstSymbols.SelectedIndex = 1
+                 Assert.Equal({"Battery  0214  002", "Buffer  0200  008", "Counter  0210  004"}, w.lstSymbols.Items.Cast(Of String)().ToArray())
                  Assert.StartsWith("Buffer  0200  008 :" & vbNewLine & "12 " & vbNewLine & "34 56 78 9A BC DE F0 ", w.txtDebugRAM.Text)
              End Sub)
     End Sub
