@@ -207,8 +207,8 @@ Partial Module Defs
         ConfigValue(107) = 3
         ConfigString(110) = "IPNOISE"
         ConfigValue(110) = &H23
-        ConfigString(111) = "SPAN"
-        ConfigValue(111) = 4
+        ConfigString(48) = "SPAN"
+        ConfigValue(48) = 4
         ConfigString(111) = "RBWFILTER"
         ConfigValue(111) = 9
         ConfigString(112) = "NUMOFAVGS"

@@ -87,15 +87,15 @@ Partial Public Class frmLT51View
             If OpenFile(CurrentFilename, "I", 2) = True Then
                 txtRxData = LineInput(2)
 
-                ' The 64 writes are bracketed by the &HA5 and &HA6 commands; keep that order.
+                ' The writes are bracketed by the &HA5 and &HA6 commands; keep that order.
                 Call TxPCEEPROMCMD(Me, &HA5, 0, 0)
                 j = &H1
                 For i = &H1900 To &H193F
                     ' Each address takes the next two hex characters, so "3F" gives 63. Past the
                     ' end of the line, Mid returns "" and Val("&H") gives 0, so a short file
-                    ' programs zeros.
+                    ' programs zeros. The frequency adjust values are written only when ticked.
                     myData = CInt(Val("&H" & Mid(txtRxData, j, 2)))
-                    Call TxPCEEPROMCMD(Me, &HA3, i, myData)
+                    If chbProgFreqCalValues.Checked Or i < CALDDSCONSTADDR Or i > CALDSPFRQERRORADDR Then Call TxPCEEPROMCMD(Me, &HA3, i, myData)
                     txtInfo.Text = txtInfo.Text & Mid(txtRxData, j, 2)
                     j = j + 2
                 Next i

@@ -39,6 +39,20 @@ Public Class ConfigurationTests
     End Sub
 
     <Fact>
+    Public Sub SpanSetsTheDecimationAsBwDoesAndRbwFilterStillSetsItsFilter()
+        SendCmd("BW:100000")
+        OnUI(Sub() W().btnUpdateLT51.PerformClick())
+        Dim ByBandwidth As Byte = Defs.ConfigData(Defs.DECIMATION)
+        SendCmd("BW:2000000")
+        SendCmd("SPAN:100000")
+        SendCmd("FILTER:RBWFILTER")
+        OnUI(Sub() W().btnUpdateLT51.PerformClick())
+        Assert.NotEqual(1, CInt(ByBandwidth))
+        Assert.Equal(ByBandwidth, Defs.ConfigData(Defs.DECIMATION))
+        Assert.Equal(CInt(Defs.RBWFILTER), CInt(Defs.ConfigData(13)))
+    End Sub
+
+    <Fact>
     Public Sub ACommandTheTablesDoNotKnowIsReportedAndNotSent()
         Dialogs.Clear()
         SendCmd("HOOK:SIDEWAYS")

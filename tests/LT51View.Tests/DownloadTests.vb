@@ -63,10 +63,17 @@ Public Class DownloadTests
         Assert.Equal(String.Concat(Enumerable.Range(&H10, 64).Select(Function(b) b.ToString("X2"))), Cal)
         OnUI(Sub() W().btnShowCalValues.PerformClick(), FileChosen("A51T1234.cal"))
         OnUI(Sub() Assert.Contains("VDCPOS" & vbTab & vbTab & Val("&H1110"), W().txtInfo.Text))
-        File.WriteAllText("new.cal", "7E" & Cal.Substring(2))
-        OnUI(Sub() W().btnProgramCalValues.PerformClick(), FileChosen("new.cal"))
-        OnUI(Sub() W().btnUploadCalValues.PerformClick(), FileChosen("again.cal"))
-        Assert.Equal("7E" & Cal.Substring(2), File.ReadAllText("again.cal"))
+        ' Unticked, the frequency adjust values (1931 to 1935) stay as the unit has them; ticked, they are written too.
+        Dim Edited As String = "7E" & Cal.Substring(2, 96) & "FFFFFFFFFF" & Cal.Substring(108)
+        File.WriteAllText("new.cal", Edited)
+        For Each Ticked As Boolean In {False, True}
+            OnUI(Sub()
+                     W().chbProgFreqCalValues.Checked = Ticked
+                     W().btnProgramCalValues.PerformClick()
+                 End Sub, FileChosen("new.cal"))
+            OnUI(Sub() W().btnUploadCalValues.PerformClick(), FileChosen("again.cal"))
+            Assert.Equal(If(Ticked, Edited, "7E" & Cal.Substring(2)), File.ReadAllText("again.cal"))
+        Next
         Dim Factory = OnTab(Function(f) f.TabFactory)
         OnUI(Sub()
                  Factory.txtEepromAddress.Text = "1900"
