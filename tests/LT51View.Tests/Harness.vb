@@ -20,7 +20,9 @@ Public Module Harness
                 UiThread.IsBackground = True
                 UiThread.Start()
                 Dim Waited As Integer = 0
-                While Application.OpenForms.Count = 0 OrElse Not Application.OpenForms(0).IsHandleCreated
+                ' Mono marks the handle created before it records the form's thread; until then
+                ' Invoke would run a step on the test's own thread, where the form's timers never tick.
+                While Application.OpenForms.Count = 0 OrElse Not Application.OpenForms(0).InvokeRequired
                     Thread.Sleep(50)
                     Waited += 50
                     If Waited > 30000 Then Throw New TimeoutException("LT51View did not start")
