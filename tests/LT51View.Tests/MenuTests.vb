@@ -20,49 +20,46 @@ Public Class MenuTests
         Return Output
     End Function
 
-    ''' <summary>Starts the program on its own, as the README does, and finds its window.</summary>
-    Private Shared Function StartedOnItsOwn(ByRef Window As String) As Process
+    ''' <summary>Starts the program on its own, as the README does, runs the steps on its window and ends it.</summary>
+    Private Shared Sub OnItsOwn(ByVal Steps As Action(Of Process, String))
         Dim Before As String() = Xdotool("search --name ^LT51View$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Dim Program = Process.Start(New ProcessStartInfo("mono", "LT51View.exe") With {.UseShellExecute = False})
-        For Tries As Integer = 1 To 100
-            Window = Xdotool("search --name ^LT51View$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Except(Before).FirstOrDefault()
-            If Window IsNot Nothing Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Threading.Thread.Sleep(1000)
-        Return Program
-    End Function
-
-    <Fact>
-    Public Sub FileExitEndsTheProgram()
-        Dim Window As String = Nothing
-        Dim Program = StartedOnItsOwn(Window)
         Try
-            Xdotool("mousemove --window " & Window & " 30 15 click 1")
-            Threading.Thread.Sleep(500)
-            Xdotool("key Down Down Return")
-            Assert.True(Program.WaitForExit(10000))
+            Dim Window As String = Nothing
+            For Tries As Integer = 1 To 100
+                Window = Xdotool("search --name ^LT51View$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Except(Before).FirstOrDefault()
+                If Window IsNot Nothing Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Threading.Thread.Sleep(1000)
+            Steps(Program, Window)
         Finally
             If Not Program.HasExited Then Program.Kill()
         End Try
     End Sub
 
     <Fact>
+    Public Sub FileExitEndsTheProgram()
+        OnItsOwn(Sub(Program, Window)
+                     Xdotool("mousemove --window " & Window & " 30 15 click 1")
+                     Threading.Thread.Sleep(500)
+                     Xdotool("key Down Down Return")
+                     Assert.True(Program.WaitForExit(10000))
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AnErrorNoHandlerCatchesIsShownAndTheProgramGoesOn()
-        Dim Window As String = Nothing
-        Dim Program = StartedOnItsOwn(Window)
-        Try
-            ' Configuration tab, then Battery Voltage with no port chosen: COM0 does not exist.
-            Xdotool("mousemove --window " & Window & " 181 40 click 1")
-            Threading.Thread.Sleep(1000)
-            Xdotool("mousemove --window " & Window & " 444 386 click 1")
-            Threading.Thread.Sleep(2000)
-            Assert.False(Program.HasExited)
-            Xdotool("key Return")
-            Assert.False(Program.WaitForExit(2000))
-            Assert.Contains(Window, Xdotool("search --name ^LT51View$"))
-        Finally
-            If Not Program.HasExited Then Program.Kill()
-        End Try
+        OnItsOwn(Sub(Program, Window)
+                     ' Configuration tab, then Battery Voltage with no port chosen: COM0 does not exist.
+                     Xdotool("mousemove --window " & Window & " 181 40 click 1")
+                     Threading.Thread.Sleep(1000)
+                     Xdotool("mousemove --window " & Window & " 444 386 click 1")
+                     Threading.Thread.Sleep(2000)
+                     Assert.False(Program.HasExited)
+                     Xdotool("key Return")
+                     Assert.False(Program.WaitForExit(2000))
+                     Assert.Contains(Window, Xdotool("search --name ^LT51View$"))
+                 End Sub)
     End Sub
 End Class
