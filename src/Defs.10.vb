@@ -89,12 +89,13 @@ Partial Module Defs
     End Sub
 
     Public Sub TxPCMEMREADCMD(ByVal obj As Object, ByRef Cmd As Byte, ByRef addrHi As Byte, ByRef addrLo As Byte, ByRef length As Byte)
+        Dim Tries As Integer
         ' A zero length sends nothing and leaves PCSYNCok unchanged.
         If length = 0 Then
             Exit Sub
         End If
         Do
-
+            Tries = Tries + 1
 
             If openCOMPort(obj) Then
                 A51Responds = False
@@ -123,7 +124,10 @@ Partial Module Defs
             End If
 
 
-        Loop While SyncPCLink(obj)
+            ' An unanswered read is sent once more after a sync; the sync closes the port.
+        Loop While SyncPCLink(obj) And Tries < 2
+        PCSYNCok = False
+        Throw New LT51Exception("Error:  Cannot find LT51, no response")
 
     End Sub
 
@@ -153,57 +157,60 @@ Partial Module Defs
 
         t2 = Microsoft.VisualBasic.Timer
         OBJ.SerialPortUSB.Open()
-        OBJ.SerialPortUSB.DiscardInBuffer()
-        OBJ.SerialPortUSB.ReceivedBytesThreshold = MAXUPLOADBYTES
+        Try
+            OBJ.SerialPortUSB.DiscardInBuffer()
+            OBJ.SerialPortUSB.ReceivedBytesThreshold = MAXUPLOADBYTES
 
-        TxData(0) = 0
-        TxData(1) = UPLOADSCREENCMD
-        TxData(2) = 0
-        TxData(3) = 0
-        TxData(4) = 1
-        TxData(5) = 0
-        OBJ.SerialPortUSB.Write(TxData, 0, 6)
-        OBJ.picLCDScreen.Visible = False
-        OBJ.picProgress.Visible = True
-        OBJ.lblProgress.Visible = True
+            TxData(0) = 0
+            TxData(1) = UPLOADSCREENCMD
+            TxData(2) = 0
+            TxData(3) = 0
+            TxData(4) = 1
+            TxData(5) = 0
+            OBJ.SerialPortUSB.Write(TxData, 0, 6)
+            OBJ.picLCDScreen.Visible = False
+            OBJ.picProgress.Visible = True
+            OBJ.lblProgress.Visible = True
 
 
-        Do
-            t1 = Microsoft.VisualBasic.Timer - t2
-            ' ProgressPercent is a fraction from 0 to 1, not a percent; 6.5 s into a TFT upload
-            ' gives 0.5.
-            ProgressPercent = t1 / TimerSamples
-            OBJ.picProgress.Refresh()
-            Application.DoEvents()
-            ' After 20% of the expected time (2.6 s for TFT), a lone waiting byte ends the wait
-            ' early.
-            If ProgressPercent > 0.2 Then
-                If OBJ.SerialPortUSB.BytesToRead = 1 Then
-                    ' Pushing t1 past TimerSamples is what ends the loop.
-                    t1 = TimerSamples + 1
+            Do
+                t1 = Microsoft.VisualBasic.Timer - t2
+                ' ProgressPercent is a fraction from 0 to 1, not a percent; 6.5 s into a TFT upload
+                ' gives 0.5.
+                ProgressPercent = t1 / TimerSamples
+                OBJ.picProgress.Refresh()
+                Application.DoEvents()
+                ' After 20% of the expected time (2.6 s for TFT), a lone waiting byte ends the wait
+                ' early.
+                If ProgressPercent > 0.2 Then
+                    If OBJ.SerialPortUSB.BytesToRead = 1 Then
+                        ' Pushing t1 past TimerSamples is what ends the loop.
+                        t1 = TimerSamples + 1
+                    End If
                 End If
-            End If
-        Loop Until t1 > TimerSamples
+            Loop Until t1 > TimerSamples
 
-        OBJ.picProgress.Visible = False
-        ProgressPercent = 0
-        OBJ.lblProgress.Visible = False
-        OBJ.picLCDScreen.Visible = True
+            OBJ.picProgress.Visible = False
+            ProgressPercent = 0
+            OBJ.lblProgress.Visible = False
+            OBJ.picLCDScreen.Visible = True
 
-        UploadScreenBytes = OBJ.SerialPortUSB.BytesToRead
-        ' UploadScreenData must hold every byte waiting, up to MAXUPLOADBYTES (11,000).
-        OBJ.SerialPortUSB.Read(UploadScreenData, 0, UploadScreenBytes)
-        TxData(0) = 0
-        TxData(1) = READDATA1CMD
-        TxData(2) = 0
-        TxData(3) = 0
-        TxData(4) = 1
-        TxData(4) = 0
-        OBJ.SerialPortUSB.Write(TxData, 0, 6)
+            UploadScreenBytes = OBJ.SerialPortUSB.BytesToRead
+            ' UploadScreenData must hold every byte waiting, up to MAXUPLOADBYTES (11,000).
+            OBJ.SerialPortUSB.Read(UploadScreenData, 0, UploadScreenBytes)
+            TxData(0) = 0
+            TxData(1) = READDATA1CMD
+            TxData(2) = 0
+            TxData(3) = 0
+            TxData(4) = 1
+            TxData(5) = 0
+            OBJ.SerialPortUSB.Write(TxData, 0, 6)
 
-        CommsDelay(OBJ, 100)
+            CommsDelay(OBJ, 100)
 
-        OBJ.SerialPortUSB.Close()
+        Finally
+            OBJ.SerialPortUSB.Close()
+        End Try
 
         LCDDisplay = 1
         ' A reply of one byte or less leaves the old picture.

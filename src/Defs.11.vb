@@ -203,7 +203,7 @@ Partial Module Defs
                         dataStrPos = 0
                         ' Each byte takes 3 characters, "XX ". A 47-character line of 16 bytes
                         ' loads 16 bytes.
-                        Do While (dataStrPos * 3) <= dataStrLen
+                        Do While (dataStrPos * 3) < dataStrLen
                             byte1 = CByte(Val("&H" & Mid(dataStr, dataStrPos * 3 + 1, 2)))
                             TxBlkOut(TxBlkLen) = byte1
                             TxBlkLen = TxBlkLen + 1

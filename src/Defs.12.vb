@@ -60,8 +60,8 @@ Partial Module Defs
             If BSLTxRx(obj, BSL_MEMOFFSET, 0, 1) <> BSL_ACK Then
               Throw New LT51Exception("Error: MEMOFFSET command not recognised")
             End If
-          ElseIf RecType = 3 Then
-            'Do until EOF
+          ElseIf RecType = 3 Or RecType = 4 Or RecType = 5 Then
+            'Do until EOF; the start and extended linear address records carry no program data
           Else
             'Extract the the data into TxBlkOut() of length RecLen
             If RecLen Then
@@ -266,8 +266,10 @@ Partial Module Defs
 
     UprChkSumL = 0
     ' Even bytes are XORed into the low checksum and odd bytes into the high one, over header and
-    ' data. With TxBlkLen 0, Words is 3 and bytes 0 to 7 are covered.
-    Words = (8 + TxBlkLen) / 2 - 1
+    ' data. With TxBlkLen 0, Words is 3 and bytes 0 to 7 are covered. An odd count ends with a low
+    ' byte whose high partner is taken as 0.
+    TxData(8 + TxBlkLen) = 0
+    Words = (8 + TxBlkLen + 1) \ 2 - 1
 
     For i = 0 To Words
       LwrChkSumL = LwrChkSumL Xor TxData((i * 2))
@@ -333,6 +335,7 @@ Partial Module Defs
       Do
         System.Windows.Forms.Application.DoEvents()
         If TimerExpired Then
+          obj.SerialPortUSB.Close()
           Throw New Exception(" Timeout: LT51 Response")
         End If
       Loop Until DSPEraseOk

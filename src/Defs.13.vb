@@ -131,7 +131,7 @@ Partial Module Defs
         gr.DrawString(Tmp, SmallFont, Brushes.Black, 280 - sz.Width, 36 + Num_Y_Values)
 
         For i = 0 To 255
-            If RecGraphXScale * i < NumRecorderResults Then
+            If RecGraphXStart + RecGraphXScale * i < NumRecorderResults Then
                 ' The expression turns the fractional sample position into an even byte offset, so
                 ' each column reads a whole Int16. Screen y grows downward, so the value is
                 ' subtracted from Num_Y_Values.
@@ -144,7 +144,7 @@ Partial Module Defs
             y1 = ClipPoint(y1)
             ' The last column has no right neighbour to join.
             If i < 255 Then
-                If RecGraphXScale * i < NumRecorderResults Then
+                If RecGraphXStart + RecGraphXScale * (i + 1) < NumRecorderResults Then
                     x2 = &H18 + (i + 1)
                     y2 = Num_Y_Values - ((BitConverter.ToInt16(RecResultArray, ((2 * (RecGraphXStart + RecGraphXScale * (i + 1))) \ 2) * 2) / 100) - ymin) * yscale
                     y2 = 36 + y2
@@ -159,6 +159,7 @@ Partial Module Defs
         TextFont.Dispose()
         SmallFont.Dispose()
         BigFont.Dispose()
+        RecgraphPen.Dispose()
     End Sub
     ''' <summary>
     ''' time is seconds from the start of the record. Date mode adds StartTime and carries whole
@@ -264,18 +265,21 @@ Partial Module Defs
             TxData(i + &H50) = Freq(i)
             TxData(i + &H58) = FEXTALK(i)
         Next i
-        ' The port is opened here and closed at the end, so it must be closed on entry.
-        ' SerialPort.Open throws on an already open port.
+        ' The port is opened here and closed at the end, even when a write fails, so it must be
+        ' closed on entry. SerialPort.Open throws on an already open port.
         obj.SerialPortUSB.Open()
-        obj.SerialPortUSB.Write(TxData, 0, 96)
-        ' Pumps UI messages until the output buffer has fully drained.
-        Do
-            Application.DoEvents()
+        Try
+            obj.SerialPortUSB.Write(TxData, 0, 96)
+            ' Pumps UI messages until the output buffer has fully drained.
+            Do
+                Application.DoEvents()
 
-        Loop While (obj.SerialPortUSB.BytesToWrite <> 0)
-        CommsDelay(obj, 50)
+            Loop While (obj.SerialPortUSB.BytesToWrite <> 0)
+            CommsDelay(obj, 50)
 
-        obj.SerialPortUSB.Close()
+        Finally
+            obj.SerialPortUSB.Close()
+        End Try
     End Sub
 
     ''' <summary>

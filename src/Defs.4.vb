@@ -165,7 +165,7 @@ Partial Module Defs
                 End If
 
                 If (ConfigData(0) And 127) = TDRValue Then
-                    TestSaveString = TestSaveString & VB6.Format((XStart + i * Xscale) / 1000, "") & ","
+                    TestSaveString = TestSaveString & VB6.Format((XStart + i * Xscale / 32) / 1000, "") & ","
                     TestSaveString = TestSaveString & VB6.Format((YStart - ((Num_Y_Values - GraphData(i)) * Yscale) / 10) / 100, "0.00") & vbCrLf
                 Else
                 End If
@@ -471,10 +471,11 @@ Partial Module Defs
             Next i
         End If
 
-        ' The three fonts are created on every call and are released here.
+        ' The three fonts and the pen are created on every call and are released here.
         fontsmall.Dispose()
         fontreg.Dispose()
         fontbold.Dispose()
+        pn.Dispose()
     End Sub
 
 End Module

@@ -41,7 +41,7 @@ Partial Module Defs
                 Call drawLogo(0, 0, gr)
                 Call gr.FillRectangle(Brushes.Black, 8, 306, BSL_MASSERASE + Num_X_Values + 88, 13)
                 '
-                Call gr.FillRectangle(Brushes.Black, 360, 0, 447, 319)
+                Call gr.FillRectangle(Brushes.White, 360, 0, 95, 319)
             Else
                 ' The mono screen is 320 by 240 from the origin. The TFT screen is 448 by 320
                 ' starting at x 8.
@@ -223,7 +223,7 @@ Partial Module Defs
                         '
                         For i = 0 To fontY - 1              ' To each row in the font, i = row
                             '
-                            CurrentX = 0 + (UploadScreenData(usPtr + 3) * 8)
+                            CurrentX = 0 + (UploadScreenData(usPtr + 3) * 8) - 1
                             For x = 0 To fontChar - 1               ' for each column in the font, x= column
                                 fontByte = UploadScreenData(fontPtr)
                                 For mask = 7 To 0 Step -1  ' for each column in the font 1 byte (8 bits) = 8 pixels
@@ -363,7 +363,7 @@ Partial Module Defs
                                         ' Style 2 again draws dots only, 3 pixels apart, starting
                                         ' 3 past the left end.
                                         If UploadScreenData(usPtr + 9) = 2 Then     'point
-                                            Do While CurrentX < maxPt(lineX1, lineX2)
+                                            Do While CurrentX + 3 < maxPt(lineX1, lineX2)
                                                 CurrentX = CurrentX + 3
                                                 Call gr.DrawImageUnscaled(blackPt, CurrentX, CurrentY)
                                             Loop
@@ -380,7 +380,7 @@ Partial Module Defs
                                             ' Style 1 clears a pixel every 4 along the solid line,
                                             ' starting 5 past the left end.
                                             If UploadScreenData(usPtr + 9) = 1 Then     'point
-                                                Do While CurrentX < maxPt(lineX1, lineX2)
+                                                Do While CurrentX + 4 < maxPt(lineX1, lineX2)
                                                     CurrentX = CurrentX + 4
                                                     Call gr.DrawImageUnscaled(whitePt, CurrentX, CurrentY)
                                                 Loop
@@ -456,7 +456,7 @@ Partial Module Defs
                                         CurrentX = minPt(lineX1, lineX2)
                                         CurrentY = lineY1            'Point(s) to draw the dot or dash
                                         If UploadScreenData(usPtr + 7) = 2 Then     'point
-                                            Do While CurrentX < maxPt(lineX1, lineX2)
+                                            Do While CurrentX + 3 < maxPt(lineX1, lineX2)
                                                 CurrentX = CurrentX + 3
                                                 Call gr.DrawImageUnscaled(blackPt, CurrentX, CurrentY)
                                             Loop
@@ -468,7 +468,7 @@ Partial Module Defs
                                             CurrentX = minPt(lineX1, lineX2) + 1            'Point(s) to draw the dot or dash
                                             CurrentY = lineY1
                                             If UploadScreenData(usPtr + 7) = 1 Then     'point
-                                                Do While CurrentX < maxPt(lineX1, lineX2)
+                                                Do While CurrentX + 4 < maxPt(lineX1, lineX2)
                                                     CurrentX = CurrentX + 4
                                                     Call gr.DrawImageUnscaled(whitePt, CurrentX, CurrentY)
                                                 Loop

@@ -285,7 +285,7 @@ Partial Module Defs
             ' ConfigData(31) picks the secondary reading: 1 THD in percent, 2 S/N, 3 S/ND, any
             ' other non-zero value SFR. Zero shows none.
             If ConfigData(31) <> 0 Then
-                If ConfigData(31) And 1 Then
+                If ConfigData(31) = 1 Then
                     testmode_str = "%"
                 Else
                     testmode_str = "dB"
@@ -293,7 +293,7 @@ Partial Module Defs
                 strsize = gr.MeasureString(testmode_str, DMMDisplayPSmall)
                 gr.DrawString(testmode_str, DMMDisplayPSmall, Brushes.Black, DMM_x_ofs(0), DMM_y_ofs(0) - 10)
                 ' display Level input from buffered meter data
-                If ConfigData(31) And 1 Then
+                If ConfigData(31) = 1 Then
                     ' DMMMeter(2) is in hundredths of a dB, so the ratio is 10^(-x/2000), times
                     ' 100 for percent: 4000 (40 dB) shows "1.000".
                     testmode_str = VB6.Format(100 * 10 ^ (-DMMMeter(2) / 2000), "0.000")
@@ -317,7 +317,7 @@ Partial Module Defs
                     strsize = gr.MeasureString(FormatStr, DMMDisplayPSmall)
                     gr.DrawString(FormatStr, DMMDisplayPSmall, Brushes.Black, DMM_x_ofs(0), DMM_y_ofs(0) - 14 - 10)
                 End If
-                TestSaveString = TestSaveString & FormatStr & "(dB)," & testmode_str & vbNewLine
+                TestSaveString = TestSaveString & FormatStr & IIf(ConfigData(31) = 1, "(%),", "(dB),") & testmode_str & vbNewLine
             End If
 
 
@@ -442,6 +442,9 @@ Partial Module Defs
         DMMDisplayPSmall.Dispose()
         DMMDisplayFont2.Dispose()
         DMMDisplayFontSmall.Dispose()
+        For Each LoadedBitmap As Bitmap In {bitmap1, bitmap2, bitmap3, OSBbitmap, RTXBitmap, TXRXBitmap, VDCBitmap, span_bmap, CF_span_bmap}
+            LoadedBitmap.Dispose()
+        Next
 
     End Sub
 

@@ -236,7 +236,7 @@ Partial Module Defs
         ConfigString(123) = "BITRATE"
         ConfigValue(123) = &H33
         ConfigString(125) = "MAGZ"
-        ConfigValue(125) = &H73
+        ConfigValue(125) = MAGZValue + FLASHCOUNT_OFS
 
         ConfigString(127) = "BW25HZ"
         ConfigValue(127) = &H2
@@ -266,7 +266,7 @@ Partial Module Defs
                 getYAXISUnits = " VDC"
             Case B_Type = TDRValue
                 getYAXISUnits = " V"
-            Case B_Type And &HA0 = &H42 Or B_Type And &HBF = MAGZValue
+            Case B_Type = &H42 Or (B_Type And &HBF) = MAGZValue
                 getYAXISUnits = " kOhms"
             Case B_Type = BSL_MEMOFFSET
                 getYAXISUnits = " dHz"

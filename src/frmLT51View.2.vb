@@ -77,7 +77,7 @@ Partial Public Class frmLT51View
             MsgBox(Mid$(InputLine, 12))
 
         ElseIf InStr(1, Mid$(InputLine, 1, 6), "INPUT", CompareMethod.Text) Then
-            OutputText = InputBox(Mid$(InputLine, 8))
+            OutputText = InputBox(Mid$(InputLine, 7))
             ' The trailing comma keeps each entry a separate comma-separated field.
             printDebug(OutputText & ",")
 

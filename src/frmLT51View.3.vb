@@ -105,11 +105,12 @@ Partial Public Class frmLT51View
             ' The 28-to-30 MHz step is scaled by 1.6 to estimate band 29. For example, band 28 =
             ' 100 and -2.2 dB at 30 MHz gives 110, so (110 - 100) * 1.6 = 16 and band 29 = 116.
             DataRead = (DataRead * -50.0 - CalRxFreqResponse(28)) * 1.6       'first calculate the next value @ 30.42 MHz
-            If DataRead + CalRxFreqResponse(28) > 511 Then
+            If DataRead + CalRxFreqResponse(28) > 255 Then
                 MsgBox("Warning: Calculated Calibration constant at 30.42 MHz is < -5.11 dB -> setting to -5.11 dB")
                 CalRxFreqResponse(29) = 255
             Else
-                CalRxFreqResponse(29) = CalRxFreqResponse(28) + CByte(DataRead)     'Use the previous value +offset
+                ' A smaller loss at 30 MHz gives a negative offset; the sum stops at 0 dB.
+                CalRxFreqResponse(29) = Math.Max(CalRxFreqResponse(28) + DataRead, 0)     'Use the previous value +offset
             End If
 
             parseInstrCommand("LT51:READ2:1000")
@@ -402,9 +403,10 @@ Partial Public Class frmLT51View
         'read the LT51 baseline values 
         PhaseIndex = 0
 
-        ' Each pass takes 211 readings from 50 kHz to 1.1 MHz. The I-phase pass fills FDRBaseLine
-        ' from 0, and the Q-phase pass continues from index 211 because PhaseIndex is not reset.
-        For FDRFreq = 50000 To 1100000 Step 5000
+        ' Each pass takes 210 readings from 50 kHz to 1.095 MHz, as many as the unit holds for a
+        ' phase. The I-phase pass fills FDRBaseLine from 0, and the Q-phase pass continues from
+        ' index 210 because PhaseIndex is not reset.
+        For FDRFreq = 50000 To 1095000 Step 5000
             parseInstrCommand("LT51:TXFREQ:" + Str(FDRFreq))
             parseInstrCommand("DELAY:300")
             parseInstrCommand("LT51:READ1")
@@ -419,7 +421,7 @@ Partial Public Class frmLT51View
         printDebugRAM(vbNewLine)
 
         parseInstrCommand("LT51:CALVDC:QPHASE")
-        For FDRFreq = 50000 To 1100000 Step 5000
+        For FDRFreq = 50000 To 1095000 Step 5000
             parseInstrCommand("LT51:TXFREQ:" + Str(FDRFreq))
             parseInstrCommand("DELAY:300")
             parseInstrCommand("LT51:READ1")
@@ -435,7 +437,7 @@ Partial Public Class frmLT51View
         TxPCEEPROMCMD(Me, 171, 7344, 105)
 
         PhaseIndex = 0
-        For FreqResp = 0 To 420
+        For FreqResp = 0 To 419
             ' BitConverter uses the machine byte order, which is little-endian on x86 Windows, so
             ' each value is sent low byte first.
             TempDataRead = System.BitConverter.GetBytes(FDRBaseLine(FreqResp))

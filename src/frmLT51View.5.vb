@@ -42,7 +42,7 @@ Partial Public Class frmLT51View
             Else
                 boxSaveFile.InitialDirectory = "C:\"
                 boxSaveFile.FileName = Defs.LT51SerialNo & ".cal"
-                boxSaveFile.ShowDialog()
+                If boxSaveFile.ShowDialog() = DialogResult.Cancel Then Exit Sub
                 CurrentFilename = boxSaveFile.FileName
             End If
             txtInfo.Text = "Uploading Calibration Data into " & CurrentFilename & vbCrLf

@@ -332,6 +332,8 @@ Partial Public Class frmLT51View
     ''' <summary>Writes the values of the test on show, as its drawing lists them, to a CSV file.</summary>
     Private Sub btnSaveTest_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSaveTest.Click
         Try
+            ' Cleared first, so that a cancelled dialog leaves it empty and writes nothing.
+            CurrentFilename = ""
             Save_File()
             If CurrentFilename = "" Then Exit Sub
             TestSaveString = ""

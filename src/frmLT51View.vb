@@ -70,13 +70,13 @@ Partial Public Class frmLT51View
                     Case 2
                         ' 2- and 4-byte values are printed with the highest-indexed RxData byte
                         ' first.
-                        OutputString = OutputString & VB6.Format(Hex(RxData(1)) & Hex(RxData(0)), "0000") & " "
+                        OutputString = OutputString & myHex(RxData(1)) & myHex(RxData(0)) & " "
                     Case 4
-                        OutputString = OutputString & VB6.Format(Hex(RxData(3)) & Hex(RxData(2)) & Hex(RxData(1)) & Hex(RxData(0)), "00000000") & " "
+                        OutputString = OutputString & myHex(RxData(3)) & myHex(RxData(2)) & myHex(RxData(1)) & myHex(RxData(0)) & " "
                     Case Else
                         While (Symbol_Offset < Symbol_Bytes)
                             OutputString = OutputString & VB6.Format(Hex(RxData(Symbol_Offset)), "0#") & " "
-                            If (Symbol_Offset Mod 16 = 0) Then
+                            If ((Symbol_Offset + 1) Mod 16 = 0) Then
                                 OutputString = OutputString & vbNewLine
                             End If
                             Symbol_Offset = Symbol_Offset + 1

@@ -117,6 +117,7 @@ Public Class ConfigurationTests
                                                                                                                 b.PerformClick()
                                                                                                                 Return True
                                                                                                             End Function))
+        Assert.StartsWith("%PDF-", File.ReadAllText("C:\C51T1234 .pdf"))
         Dim Text = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("pdftotext", """C:\C51T1234 .pdf"" -") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd()
         Assert.Contains("A51T1234", Text)
         Assert.Contains("Level -10dBm", Text)

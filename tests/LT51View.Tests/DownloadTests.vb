@@ -20,14 +20,22 @@ Public Class DownloadTests
         File.WriteAllText("micro.txt", "@F000" & vbCrLf & "31 40 00 0A B2 40 80 5A" & vbCrLf & "@FFFE" & vbCrLf & "00 F0" & vbCrLf & "q" & vbCrLf)
         ProgramMicro("micro.txt", True)
         OnUI(Sub() Assert.EndsWith("bytes programmed, verifying  10 bytes OK" & vbCrLf, W().txtInfo.Text))
-        File.WriteAllText("micro.hex", ":04F000003140000A91" & vbCrLf & ":02FFFE0000F011" & vbCrLf & ":00000001FF" & vbCrLf)
+        ' The start address record (type 5) carries no program data.
+        File.WriteAllText("micro.hex", ":04F000003140000A91" & vbCrLf & ":0400000500F0000007" & vbCrLf & ":02FFFE0000F011" & vbCrLf & ":00000001FF" & vbCrLf)
         ProgramMicro("micro.hex", True)
         OnUI(Sub()
-                 Assert.EndsWith("6 bytes OK" & vbCrLf, W().txtInfo.Text)
+                 Assert.EndsWith("verifying  6 bytes OK" & vbCrLf, W().txtInfo.Text)
                  ' Reset loads the program counter from the reset vector just programmed.
                  W().btnResetMicro.PerformClick()
                  Assert.EndsWith("Micro reset" & vbCrLf, W().txtInfo.Text)
              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnOddByteCountWithATrailingSpaceAndABlankLineProgramsJustItsBytes()
+        File.WriteAllText("odd.txt", "@F000" & vbCrLf & "31 40 00 " & vbCrLf & vbCrLf & "q" & vbCrLf)
+        ProgramMicro("odd.txt", True)
+        OnUI(Sub() Assert.EndsWith(" 3 bytes programmed, verifying  3 bytes OK" & vbCrLf, W().txtInfo.Text))
     End Sub
 
     <Fact>
@@ -58,6 +66,9 @@ Public Class DownloadTests
     <Fact>
     Public Sub CalibrationValuesUploadShowAndProgramBack()
         File.Delete("c:\a51\code\MSP430\a51.lst")
+        File.Delete("A51T1234.cal")
+        OnUI(Sub() W().btnUploadCalValues.PerformClick(), AddressOf Cancelled)
+        Assert.False(File.Exists("A51T1234.cal"))
         OnUI(Sub() W().btnUploadCalValues.PerformClick(), FileChosen("A51T1234.cal"))
         Dim Cal As String = File.ReadAllText("A51T1234.cal")
         Assert.Equal(String.Concat(Enumerable.Range(&H10, 64).Select(Function(b) b.ToString("X2"))), Cal)

@@ -47,14 +47,14 @@ Public Class FactoryTests
                  Assert.Equal({"0200  008  Buffer", "0210  004  Counter", "0214  002  Battery"}, w.lstSymbols.Items.Cast(Of String)().ToArray())
                  w.txtDebugRAM.Text = ""
                  w.lstSymbols.SelectedIndex = 1
-                 Assert.StartsWith("0210  004  Counter :" & vbNewLine & "00004321 ", w.txtDebugRAM.Text)
+                 Assert.StartsWith("0210  004  Counter :" & vbNewLine & "04030201 ", w.txtDebugRAM.Text)
                  ' Focus moves as a click moves it; the name order stays while a symbol is chosen.
                  w.optSortName.Focus()
                  w.optSortName.Checked = True
                  w.lstSymbols.Focus()
                  w.lstSymbols.SelectedIndex = 1
                  Assert.Equal({"Battery  0214  002", "Buffer  0200  008", "Counter  0210  004"}, w.lstSymbols.Items.Cast(Of String)().ToArray())
-                 Assert.StartsWith("Buffer  0200  008 :" & vbNewLine & "12 " & vbNewLine & "34 56 78 9A BC DE F0 ", w.txtDebugRAM.Text)
+                 Assert.StartsWith("Buffer  0200  008 :" & vbNewLine & "12 34 56 78 9A BC DE F0 " & vbNewLine, w.txtDebugRAM.Text)
              End Sub)
     End Sub
 
@@ -130,8 +130,14 @@ Public Class FactoryTests
         Assert.Equal({"40", "3F", "24", "22"}, {Eeprom("1940"), Eeprom("1941"), Eeprom("195C"), Eeprom("195D")})
 
         OnUI(Sub() FactoryTab().btnCalibrateFDR.PerformClick())
-        OnUI(Sub() Assert.EndsWith("Finished" & vbNewLine, FactoryTab().txtDebugRAM.Text))
+        OnUI(Sub()
+                 Assert.EndsWith("Finished" & vbNewLine, FactoryTab().txtDebugRAM.Text)
+                 ' Each phase gives the 210 readings the unit holds for it: 420 values, 840 bytes from 1CB0.
+                 Dim Lines As String() = FactoryTab().txtDebugRAM.Text.Split({vbNewLine}, StringSplitOptions.None)
+                 Dim First As Integer = Array.IndexOf(Lines, "FREQ(Hz), LT51") + 1
+                 Assert.Equal({210, 210}, {Lines(First).Count(Function(c) c = ","c), Lines(First + 1).Count(Function(c) c = ","c)})
+             End Sub)
         Assert.Equal(Hex(Defs.FDRBaseLine(0) And &HFF), Eeprom("1CB0"))
-        Assert.Equal(Hex(Defs.FDRBaseLine(420) And &HFF), Eeprom("1E58"))
+        Assert.Equal(Hex(Defs.FDRBaseLine(419) And &HFF), Eeprom("1FF6"))
     End Sub
 End Class

@@ -130,6 +130,12 @@ Public Module Harness
                End Function
     End Function
 
+    ''' <summary>Cancels an open or save dialog.</summary>
+    Public Function Cancelled(ByVal f As Form) As Boolean
+        Click(f, "Cancel")
+        Return True
+    End Function
+
     ''' <summary>Chooses COMn in the USB Port box, as the user does.</summary>
     Public Sub ChoosePort(ByVal Port As Integer, Optional ByVal Answer As Func(Of Form, Boolean) = Nothing)
         OnUI(Sub()

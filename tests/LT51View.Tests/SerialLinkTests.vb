@@ -42,4 +42,37 @@ Public Class SerialLinkTests
             StopStandIn(Silent)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AReadThatAUnitInSyncNeverAnswersEndsWithAnError()
+        ' A unit that answers each sync and nothing else.
+        Dim Mute = Process.Start(New ProcessStartInfo("socat", "PTY,link=COM9,raw,echo=0 STDIO") With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+        Dim Answering As New Threading.Thread(Sub()
+                                                  Dim b As Integer = Mute.StandardOutput.BaseStream.ReadByte()
+                                                  While b >= 0
+                                                      If b = &H99 Then
+                                                          Mute.StandardInput.BaseStream.WriteByte(&HBB)
+                                                          Mute.StandardInput.BaseStream.Flush()
+                                                      End If
+                                                      b = Mute.StandardOutput.BaseStream.ReadByte()
+                                                  End While
+                                              End Sub) With {.IsBackground = True}
+        Answering.Start()
+        Try
+            While Not File.Exists("COM9")
+                Threading.Thread.Sleep(50)
+            End While
+            ChoosePort(9)
+            OnTab(Function(f) f.TabConfig)
+            Dialogs.Clear()
+            Dim Sending = Threading.Tasks.Task.Run(Sub() OnUI(Sub()
+                                                                  MainWindow().cbxLT51Cmd.Text = "READ1"
+                                                                  MainWindow().btnSendCmd.PerformClick()
+                                                              End Sub))
+            Assert.True(Sending.Wait(30000), "READ1 still waits for the unit")
+            Assert.Equal({"Error:  Cannot find LT51, no response"}, Dialogs.Distinct().ToArray())
+        Finally
+            StopStandIn(Mute)
+        End Try
+    End Sub
 End Class

@@ -55,6 +55,10 @@ Public Class UploadTests
         Dim Saved As String = File.ReadAllText(Csv)
         Assert.Contains("48.50", Saved)
         Assert.Contains("TxLevel,-10.00 dBm", Saved)
+        ' A cancelled save writes nothing, not even to the file last used.
+        File.WriteAllText(Csv, "kept")
+        OnUI(Sub() W().btnSaveTest.PerformClick(), AddressOf Cancelled)
+        Assert.Equal("kept", File.ReadAllText(Csv))
     End Sub
 
     <Fact>
@@ -115,5 +119,66 @@ Public Class LongListTests
         Finally
             StopStandIn(Socat)
         End Try
+    End Sub
+End Class
+
+''' <summary>
+''' A unit that also holds an S/ND DMM test, a TDR graph and an impedance graph (copies of the
+''' sample's tests in other modes), on COM7 for this class alone.
+''' </summary>
+Public Class OtherModesTests
+    Implements IDisposable
+    Private ReadOnly Socat As Diagnostics.Process
+
+    ''' <summary>A saved test on Page: the sample's record on FromPage with its bytes edited (old, new, ...).</summary>
+    Private Shared Function SavedTest(ByVal List As Integer, ByVal Page As Integer, ByVal Mode As String, ByVal FromPage As Integer, ByVal ParamArray Edits As String()) As String
+        Dim Record As String = String.Join(vbLf, SampleState().Split(CChar(vbLf)).Where(Function(l) l.StartsWith("record " & FromPage & " ")))
+        For e As Integer = 0 To Edits.Length - 1 Step 2
+            Record = Record.Replace(Edits(e), Edits(e + 1))
+        Next
+        Return String.Format("test {0} {1} {2} 00 16-06-21 11:45:30", List, Page, Mode) & vbLf & Record.Replace("record " & FromPage & " ", "record " & Page & " ") & vbLf
+    End Function
+
+    Public Sub New()
+        ' Config 0 is the mode; config 31 picks the secondary reading, 3 for S/ND.
+        Socat = StandIn(SampleState() &
+            SavedTest(0, 2, "60", 1, "18 FC 41", "18 FC 60", "record 1 00 00 00 00 00 01 00 00 00 00", "record 1 00 00 00 00 00 01 00 00 00 03") &
+            SavedTest(1, 22, "22", 21, "3A 33 30 00 00 00 00 00 00 00 00 00 00 20", "3A 33 30 00 00 00 00 00 00 00 00 00 00 22") &
+            SavedTest(1, 23, "37", 21, "3A 33 30 00 00 00 00 00 00 00 00 00 00 20", "3A 33 30 00 00 00 00 00 00 00 00 00 00 37"), 7)
+        ChoosePort(7)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        StopStandIn(Socat)
+    End Sub
+
+    Private Shared Sub Recall(ByVal List As String, ByVal Index As Integer)
+        Dim W = OnTab(Function(f) f.TabUpload)
+        OnUI(Sub()
+                 W.cbxUpload.SelectedIndex = -1
+                 W.cbxUpload.SelectedItem = List
+                 W.lstSavedTests.SelectedIndex = Index
+             End Sub)
+    End Sub
+
+    Private Shared Function SavedCsv() As String
+        Dim Csv As String = Path.GetFullPath("other.csv")
+        OnUI(Sub() MainWindow().btnSaveTest.PerformClick(), FileChosen(Csv))
+        Return File.ReadAllText(Csv)
+    End Function
+
+    <Fact>
+    Public Sub AnSndReadingIsSavedInDbAsTheUnitShowsIt()
+        Recall("Saved DMM Tests", 1)
+        Assert.Contains("S/ND(dB),12.34", SavedCsv())
+    End Sub
+
+    <Fact>
+    Public Sub ATdrGraphSavesTheDistancesOfItsScaleAndAnImpedanceGraphListsKOhms()
+        Recall("Saved Graph Tests", 1)
+        ' 240 points over 361 mm / 32 a point: the last at 2.696 m, as the screen's scale ends.
+        Assert.Contains(vbCrLf & "2.69621875,", SavedCsv())
+        Recall("Saved Graph Tests", 2)
+        OnUI(Sub() Assert.EndsWith(" kOhms", CStr(MainWindow().lstGraphValues.Items(0))))
     End Sub
 End Class
