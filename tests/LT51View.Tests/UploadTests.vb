@@ -182,3 +182,27 @@ Public Class OtherModesTests
         OnUI(Sub() Assert.EndsWith(" kOhms", CStr(MainWindow().lstGraphValues.Items(0))))
     End Sub
 End Class
+
+''' <summary>A unit with the TFT display (micro 2.x), on COM7 for this class alone.</summary>
+Public Class TftScreenTests
+    <Fact>
+    Public Sub TheRightHandPanelOfAnUploadedTftScreenStaysWhite()
+        ' Its screen: one black line from (40, 200) to (80, 200) in the TFT record layout.
+        Dim State As String = String.Join(vbLf, SampleState().Split(CChar(vbLf)).Where(Function(l) Not l.StartsWith("screen "))).Replace("micro 4.2 ", "micro 2.2 ")
+        Dim Socat = StandIn(State & vbLf & "screen 02 00 28 00 C8 00 50 00 C8 00 01" & vbLf, 7)
+        Try
+            ChoosePort(7)
+            Dim W = OnTab(Function(f) f.TabUpload)
+            OnUI(Sub()
+                     W.cbxUpload.SelectedIndex = -1
+                     W.cbxUpload.SelectedItem = "Upload Screen"
+                     Dim Shot As New Bitmap(W.picLCDScreen.Width, W.picLCDScreen.Height)
+                     Defs.paint_LCDScreen(Graphics.FromImage(Shot))
+                     Assert.Equal(Color.Black.ToArgb(), Shot.GetPixel(60, 200).ToArgb())
+                     Assert.Equal(Color.White.ToArgb(), Shot.GetPixel(400, 100).ToArgb())
+                 End Sub)
+        Finally
+            StopStandIn(Socat)
+        End Try
+    End Sub
+End Class
