@@ -7,7 +7,8 @@ Public Class UploadTests
         Return OnTab(Function(f) f.TabUpload)
     End Function
 
-    Private Shared Sub ChooseAction(ByVal Action As String)
+    ''' <summary>Chooses this entry of the Upload tab's Action box, as the user does.</summary>
+    Friend Shared Sub ChooseAction(ByVal Action As String)
         OnUI(Sub()
                  W().cbxUpload.SelectedIndex = -1
                  W().cbxUpload.SelectedItem = Action
@@ -99,11 +100,10 @@ Public Class LongListTests
         Dim Socat = StandIn(SampleState() & String.Join(vbLf, Saved) & vbLf, 7)
         Try
             ChoosePort(7)
-            Dim W = OnTab(Function(f) f.TabUpload)
+            UploadTests.ChooseAction("Saved DMM Tests")
+            Dim W = MainWindow()
             Dim Times As Func(Of String()) = Function() W.lstSavedTests.Items.Cast(Of String)().Select(Function(t) t.Substring(t.LastIndexOf(vbTab) + 1)).ToArray()
             OnUI(Sub()
-                     W.cbxUpload.SelectedIndex = -1
-                     W.cbxUpload.SelectedItem = "Saved DMM Tests"
                      Assert.Equal({"10:30:00", "00:00:01", "00:00:02", "00:00:03", "00:00:04", "00:00:05", "00:00:06", "00:00:07", "00:00:08", "00:00:09"}, Times())
                      Assert.True(W.btnNextPage.Visible AndAlso W.btnPrevPage.Visible)
                      ' The first page is 131 - 120 = 11; Next steps it down 10 and no lower than 2.
@@ -153,12 +153,8 @@ Public Class OtherModesTests
     End Sub
 
     Private Shared Sub Recall(ByVal List As String, ByVal Index As Integer)
-        Dim W = OnTab(Function(f) f.TabUpload)
-        OnUI(Sub()
-                 W.cbxUpload.SelectedIndex = -1
-                 W.cbxUpload.SelectedItem = List
-                 W.lstSavedTests.SelectedIndex = Index
-             End Sub)
+        UploadTests.ChooseAction(List)
+        OnUI(Sub() MainWindow().lstSavedTests.SelectedIndex = Index)
     End Sub
 
     Private Shared Function SavedCsv() As String
@@ -192,10 +188,9 @@ Public Class TftScreenTests
         Dim Socat = StandIn(State & vbLf & "screen 02 00 28 00 C8 00 50 00 C8 00 01" & vbLf, 7)
         Try
             ChoosePort(7)
-            Dim W = OnTab(Function(f) f.TabUpload)
+            UploadTests.ChooseAction("Upload Screen")
+            Dim W = MainWindow()
             OnUI(Sub()
-                     W.cbxUpload.SelectedIndex = -1
-                     W.cbxUpload.SelectedItem = "Upload Screen"
                      Dim Shot As New Bitmap(W.picLCDScreen.Width, W.picLCDScreen.Height)
                      Defs.paint_LCDScreen(Graphics.FromImage(Shot))
                      Assert.Equal(Color.Black.ToArgb(), Shot.GetPixel(60, 200).ToArgb())
