@@ -35,8 +35,8 @@ Partial Module Defs
         If VB.Left(LineOfText, 1) = ":" Then
           'Extract the the record length
           RecLen = VB.Val("&H" & VB.Mid(LineOfText, 2, 2))
-          RecAddr = VB.Val("&H" & VB.Mid(LineOfText, 4, &H4s))
-          RecType = VB.Val("&H" & VB.Mid(LineOfText, 8, &H2S))
+          RecAddr = VB.Val("&H" & VB.Mid(LineOfText, 4, 4))
+          RecType = VB.Val("&H" & VB.Mid(LineOfText, 8, 2))
 
           ' A block is flushed before this record is added if it has reached 232 bytes, if the
           ' record is not data (so data before a segment switch or end of file goes out first), or
@@ -88,7 +88,7 @@ Partial Module Defs
       parseHEXFile = BSL_ACK
 
     Catch ex As Exception 'Error
-      parseHEXFile = &HA0
+      parseHEXFile = BSL_NAK
       Throw
 
     Finally
@@ -119,7 +119,7 @@ Partial Module Defs
       A51Responds = False
 
       'The first character sent to the LT51 must be 0x80 to sync the serial port to the 6813.
-      TxData(0) = 128
+      TxData(0) = BSL_SYNC
 
       obj.SerialPortUSB.Write(TxData, 0, 1)
 
@@ -137,7 +137,7 @@ Partial Module Defs
       Retries = Retries + 1
     Loop Until Retries > 3
     obj.txtInfo.Text = obj.txtInfo.Text & "Sync Err "
-    BSLSync = &HA0
+    BSLSync = BSL_NAK
   End Function
 
   '****************************************************************************
@@ -161,18 +161,18 @@ Partial Module Defs
 
     ' Every command is preceded by a sync.
     If BSLSync(obj) <> BSL_ACK Then
-      BSLTxRx = &HA0
+      BSLTxRx = BSL_NAK
       Exit Function
     End If
 
     'build up the transmit data
-    TxData(0) = &H80
+    TxData(0) = BSL_SYNC
 
     TxData(1) = Cmd
 
     'Calc and add the data count
     Select Case Cmd
-      Case BSL_RXBLK, BSL_ERASE, &H18, &H1A, BSL_RXID, BSL_MEMOFFSET
+      Case BSL_RXBLK, BSL_ERASE, BSL_MASSERASE, BSL_LOADPC, BSL_RXID, BSL_MEMOFFSET
         ' The count byte is sent twice. For TXBLK it covers the 4 header bytes from TxData(4) plus
         ' the data, e.g. 232 data bytes give 236.
         TxData(2) = 4
@@ -190,13 +190,13 @@ Partial Module Defs
     TxData(4) = LSB
     TxData(5) = MSB
     Select Case Cmd
-      Case &H18, BSL_RXID
+      Case BSL_MASSERASE, BSL_RXID
         TxData(6) = 6
         TxData(7) = &HA5 'EEPROMUNPROTECTCMD
       Case BSL_ERASE
         TxData(6) = 2
         TxData(7) = &HA5 'EEPROMUNPROTECTCMD
-      Case BSL_TXPWORD, BSL_TXBLK, BSL_RXBLK, &H1A
+      Case BSL_TXPWORD, BSL_TXBLK, BSL_RXBLK, BSL_LOADPC
         TxData(6) = length
         TxData(7) = 0
       Case BSL_MEMOFFSET
@@ -226,10 +226,10 @@ Partial Module Defs
     End If
 
     If Cmd = BSL_RXID Then
-      ' These constants are used here as numbers: a threshold of 22 bytes, and 16 bytes to copy.
-      ' Length is ByRef, so the caller's value becomes 16.
-      obj.SerialPortUSB.ReceivedBytesThreshold = BSL_ERASE
-      length = BSL_TXPWORD
+      ' A threshold of 22 bytes, and 16 bytes to copy. Length is ByRef, so the caller's value
+      ' becomes 16.
+      obj.SerialPortUSB.ReceivedBytesThreshold = 22
+      length = 16
     End If
 
     TimerExpired = False
@@ -238,7 +238,7 @@ Partial Module Defs
     Do
       System.Windows.Forms.Application.DoEvents()
       If TimerExpired Then
-        Return &HA0
+        Return BSL_NAK
       End If
     Loop Until A51Responds
     obj.tmrComms.Enabled = False
@@ -250,7 +250,7 @@ Partial Module Defs
       Next
       Return BSL_ACK
     Else
-      If RxData(0) = &HA0 Then
+      If RxData(0) = BSL_NAK Then
         obj.txtInfo.Text = obj.txtInfo.Text & "NAK Err "
       End If
       Return RxData(0)
@@ -300,9 +300,9 @@ Partial Module Defs
   Public Sub ProgCalFreqResp(ByVal obj As Object, ByVal Type As Byte)
     Dim Cnt, Cnt1 As Byte
 
-    If Type = 0 Then
-      TxPCEEPROMCMD(obj, &HA5, 0, 1)
-      TxPCEEPROMCMD(obj, &HAB, &H1940, &H4)
+    If Type = TXCAL Then
+      TxPCEEPROMCMD(obj, EEPROMUNPROTECTCMD, 0, 1)
+      TxPCEEPROMCMD(obj, EEPROMWRITEBLOCKCMD, CALTXRESPADDR, &H4)
 
       'Next manually update the CAL TX data table in A51
       'This uses, as source of data, the vb CalTxFreqResponse data array
@@ -358,9 +358,9 @@ Partial Module Defs
     CommsDelay(obj, 50)
     obj.SerialPortUSB.Close()
 
-    If Type = 0 Then
+    If Type = TXCAL Then
       ' This protects the EEPROM again after the unprotect sent at the start of Type 0.
-      TxPCEEPROMCMD(obj, &HA6, 0, 1)  'EEPROM Write protect
+      TxPCEEPROMCMD(obj, EEPROMPROTECTCMD, 0, 1)  'EEPROM Write protect
     End If
 
   End Sub

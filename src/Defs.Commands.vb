@@ -212,7 +212,7 @@ Partial Module Defs
             OBJ.SerialPortUSB.Close()
         End Try
 
-        LCDDisplay = 1
+        LCDDisplay = LCDSCREENDISPLAY
         ' A reply of one byte or less leaves the old picture.
         If UploadScreenBytes > 1 Then OBJ.picLCDScreen.Refresh()
 
@@ -228,8 +228,8 @@ Partial Module Defs
         Dim i As Short
 
         If PCSYNCok Then
-            ' &HAC And &H80 is &H80, so only bit 7 is set and the mode helpers below see p = 0.
-            ConfigData(0) = CONFIGLT51CMD And &H80
+            ' Only the list bit, bit 7, is set, so the mode helpers below see p = 0.
+            ConfigData(MEASMODE) = LISTMODE
             obj.lstSavedTests.Items.Clear()
 
             NumSavedTests = RxData(0)
@@ -246,15 +246,15 @@ Partial Module Defs
 
             For SavedTestListHdrIndex = 1 To NumSavedTests
                 SavedTestListNumResults(SavedTestListHdrIndex) = 0
-                ' Each saved-test header is BSL_MEMOFFSET (33) bytes after the count byte at
+                ' Each saved-test header is 33 bytes, after the count byte at
                 ' RxData(0): page at +1, mode at +2, parameter at +3. For entry 2, that is
                 ' RxData(34), RxData(35) and RxData(36).
-                SavedTestListPage(SavedTestListHdrIndex) = RxData(1 + ((SavedTestListHdrIndex - 1) * BSL_MEMOFFSET))
-                SavedTestListMeasMode(SavedTestListHdrIndex) = RxData(2 + ((SavedTestListHdrIndex - 1) * BSL_MEMOFFSET))
-                ' The date is 8 bytes from BSL_TXBLK and the time is the next 8. For entry 1 that
+                SavedTestListPage(SavedTestListHdrIndex) = RxData(1 + ((SavedTestListHdrIndex - 1) * 33))
+                SavedTestListMeasMode(SavedTestListHdrIndex) = RxData(2 + ((SavedTestListHdrIndex - 1) * 33))
+                ' The date is 8 bytes from byte 18 and the time is the next 8. For entry 1 that
                 ' is RxData(18..25) and RxData(26..33); for entry 2 it is RxData(51..58) and
                 ' RxData(59..66).
-                FirstDataIndex = BSL_TXBLK + ((SavedTestListHdrIndex - 1) * BSL_MEMOFFSET)
+                FirstDataIndex = 18 + ((SavedTestListHdrIndex - 1) * 33)
                 SavedTestListDate(SavedTestListHdrIndex) = ""
                 SavedTestListTime(SavedTestListHdrIndex) = ""
                 For i = 0 To 7
@@ -274,8 +274,8 @@ Partial Module Defs
                 Next
                 ' Both slots take the last listed entry's parameter, so GetZINTerm's 4-wire check
                 ' afterwards reflects that test.
-                ConfigData(15) = RxData(3 + ((SavedTestListHdrIndex - 1) * BSL_MEMOFFSET))
-                ConfigData(31) = RxData(3 + ((SavedTestListHdrIndex - 1) * BSL_MEMOFFSET))
+                ConfigData(OHMS) = RxData(3 + ((SavedTestListHdrIndex - 1) * 33))
+                ConfigData(DISTORTION) = RxData(3 + ((SavedTestListHdrIndex - 1) * 33))
                 StrLstSave = "01234567890123"
                 ' LSet pads or cuts the mode name to 14 characters, the length of the sample
                 ' string, so the tab-separated columns line up.
@@ -343,7 +343,7 @@ Partial Module Defs
             End If
             Exit Function
         End If
-        If p = 66 Or p = BSL_MEMOFFSET Or p = 65 Then '"B" or "A"   series DC current injection, voltage at 5 and 6 
+        If p = 66 Or p = 33 Or p = 65 Then '"B" or "A"   series DC current injection, voltage at 5 and 6 
             GetZINTerm = 0
             Exit Function
         End If
@@ -351,7 +351,7 @@ Partial Module Defs
             GetZINTerm = 1
             Exit Function
         End If
-        If GetTXRXMode() = 1 Or p = FLASHCOUNT_OFS Then  'in Generator or Flash Tester mode
+        If GetTXRXMode() = 1 Or p = 64 Then  'in Generator or Flash Tester mode
             GetZINTerm = ConfigData(8)      'Gen/flash ouput source in term
             Exit Function
         End If
@@ -379,7 +379,7 @@ Partial Module Defs
                     GetTXRXMode = ConfigData(9)             'Specified by param 9
                 End If
             End If
-        ElseIf p = FLASHCOUNT_OFS Then                '64 = @
+        ElseIf p = 64 Then                '64 = @
             GetTXRXMode = ConfigData(9)             'Specified by param 9
         ElseIf p = 67 Or p = MAGZValue Then              '"C"
             GetTXRXMode = 0                                 'Receive

@@ -39,8 +39,8 @@ Partial Module Defs
         Dim FormatStr As String
 
 
-        testmode = ConfigData(0) And &H7F
-        showoffhook = testmode And &H20
+        testmode = ConfigData(MEASMODE) And &H7F
+        showoffhook = testmode And DSPMODE
         If showoffhook Then
             ' With bit 5 set, bit 6 is cleared as well, so the comparisons below against &H21,
             ' &H30, &H31, &H38 and 40 (&H28) ignore it. Modes without bit 5, such as 65 (&H41),
@@ -59,24 +59,24 @@ Partial Module Defs
         Call UpdateScreen(gr)
 
 
-        If testmode And 4 Then '   Input impedance bridging?
+        If testmode And BRIDGEMODE Then '   Input impedance bridging?
             gr.DrawImage(bitmap1, 0, 22)
-        ElseIf testmode And 8 Then ' is it current measurement?
-            If testmode = 40 Then
+        ElseIf testmode And BALMODE Then ' is it current measurement?
+            If testmode = OSB Then
                 gr.DrawImage(OSBbitmap, 0, 22)
             Else
                 gr.DrawImage(bitmap2, 0, 22)
             End If
         Else
-            ' When GetTXRXMode returns OFF, ConfigData(11) = 1 picks the off-hook diagram.
-            If GetTXRXMode() = OFF Then
-                If ConfigData(11) = 1 Then
+            ' When GetTXRXMode returns 0, ConfigData(11) = 1 picks the off-hook diagram.
+            If GetTXRXMode() = 0 Then
+                If ConfigData(HOOK) = OFFHOOK Then
                     gr.DrawImage(bitmap3, 0, 22)
                 Else
                     gr.DrawImage(RTXBitmap, 0, 22)
                 End If
             Else
-                If testmode = 65 Then
+                If testmode = DMM_VOLTAGE Then
                     gr.DrawImage(VDCBitmap, 0, 22)
                 Else
                     gr.DrawImage(TXRXBitmap, 0, 22)
@@ -89,8 +89,8 @@ Partial Module Defs
 
 
         ' Same bit as testmode And 4, since the masks above keep bit 2.
-        If (ConfigData(0) And &H4) = 0 Then
-            If GetZINTerm() = OFF And (GetTXRXMode() = THD) Then
+        If (ConfigData(MEASMODE) And BRIDGEMODE) = 0 Then
+            If GetZINTerm() = 0 And (GetTXRXMode() = 1) Then
                 strsize = gr.MeasureString("HiZ", DMMDisplayFontSmall)
                 gr.FillRectangle(Brushes.White, 190, 45, 30, 14)
                 gr.DrawString("HiZ", DMMDisplayFontSmall, Brushes.Black, 217 - strsize.Width, 45)
@@ -98,18 +98,18 @@ Partial Module Defs
 
             ' Mode &H41 with ConfigData(11) = 0 has a fixed 1 MOhm input, so the label is drawn
             ' without looking up ZStrings.
-            If ConfigData(0) = &H41 And ConfigData(11) = 0 Then
+            If ConfigData(MEASMODE) = DMM_VOLTAGE And ConfigData(HOOK) = ONHOOK Then
                 gr.DrawString("1 M", DMMDisplayFontSmall, Brushes.Black, 190, 62) 'draw ohm symbol for 1M input Z
                 Call drawOhmRegular(208, 62, 0, gr)
             Else
-                strsize = gr.MeasureString(ZStrings(GetZMode(6)), DMMDisplayFontSmall)
+                strsize = gr.MeasureString(ZStrings(GetZMode(ZRTX)), DMMDisplayFontSmall)
 
                 ' "TN12" has no ohm symbol after it, so it is right-aligned 10 px further right to
                 ' fill that space.
-                If ZStrings(GetZMode(6)) = "TN12" Then
-                    gr.DrawString(ZStrings(GetZMode(6)), DMMDisplayFontSmall, Brushes.Black, 220 - strsize.Width, 65)
+                If ZStrings(GetZMode(ZRTX)) = "TN12" Then
+                    gr.DrawString(ZStrings(GetZMode(ZRTX)), DMMDisplayFontSmall, Brushes.Black, 220 - strsize.Width, 65)
                 Else
-                    gr.DrawString(ZStrings(GetZMode(6)), DMMDisplayFontSmall, Brushes.Black, 210 - strsize.Width, 65)
+                    gr.DrawString(ZStrings(GetZMode(ZRTX)), DMMDisplayFontSmall, Brushes.Black, 210 - strsize.Width, 65)
                     Call drawOhmRegular(210, 65, 0, gr)
                 End If
             End If
@@ -120,23 +120,23 @@ Partial Module Defs
         ' a non-zero CenterFreq does.
         If Num_X_Values = 240 Then
             ' if using MID RES
-            ShowCenterFreq = (ConfigData(13) And &HFE)
+            ShowCenterFreq = (ConfigData(FILTER) And &HFE)
         Else
             ShowCenterFreq = (CenterFreq > 0)
         End If
 
-        If Not (ConfigData(0) = &H41) Then
+        If Not (ConfigData(MEASMODE) = DMM_VOLTAGE) Then
             If ShowCenterFreq Then
                 gr.DrawImage(CF_span_bmap, 176, 105)
             Else
                 gr.DrawImage(span_bmap, 175, 105)
-                If ConfigData(4) > 7 Then
+                If ConfigData(DECIMATION) > 7 Then
                     ' Span is resolution times points across: FreqRes 0.5 with 240 points gives
                     ' 120. Codes above 7 use 231 points. The Single product is rounded into an
                     ' Integer.
-                    span = (FreqRes(ConfigData(4)) * 231)
+                    span = (FreqRes(ConfigData(DECIMATION)) * 231)
                 Else
-                    span = (FreqRes(ConfigData(4)) * (0 + Num_X_Values))
+                    span = (FreqRes(ConfigData(DECIMATION)) * Num_X_Values)
                 End If
                 FormatStr = formatFREQ2(span) & " kHz"
                 strsize = gr.MeasureString(FormatStr, DMMDisplayFontSmall)
@@ -148,26 +148,25 @@ Partial Module Defs
             End If
         End If
 
-        If (ConfigData(0) And &H20) Then
+        If (ConfigData(MEASMODE) And DSPMODE) Then
             ' Drawn white on black, only for a non-zero filter code outside TDR mode.
-            If ConfigData(13) <> 0 And testmode <> TDRValue Then
-                FormatStr = FilterStrings(ConfigData(13))
+            If ConfigData(FILTER) <> 0 And testmode <> TDRValue Then
+                FormatStr = FilterStrings(ConfigData(FILTER))
                 strsize = gr.MeasureString(FormatStr, DMMDisplayFontSmall)
                 gr.FillRectangle(Brushes.Black, 190 - strsize.Width - 1, 101, strsize.Width, 12)
                 gr.DrawString(FormatStr, DMMDisplayFontSmall, Brushes.White, 190 - strsize.Width, 100)
             End If
             ' The filter name is logged even when it is not drawn (code 0 or TDR mode), so
             ' FilterStrings needs an entry at index 0.
-            TestSaveString = TestSaveString & "Filter," & FilterStrings(ConfigData(13)) & vbNewLine
+            TestSaveString = TestSaveString & "Filter," & FilterStrings(ConfigData(FILTER)) & vbNewLine
 
-            If LCDDisplay <> 5 Then
-                ' BSL_TXBLK is used here only as an index into ConfigData. Low nibble 2 draws
-                ' OVLD, 1 draws RNG, other values draw nothing.
-                If (ConfigData(BSL_TXBLK) And 15) = 2 Then
+            If LCDDisplay <> LCDRECORDERDISPLAY Then
+                ' Low nibble 2 draws OVLD, 1 draws RNG, other values draw nothing.
+                If (ConfigData(RANGEMSG) And 15) = RXOVERLOADMSG Then
                     strsize = gr.MeasureString("OVLD", DMMDisplayFontSmall)
                     gr.FillRectangle(Brushes.Black, 250 - strsize.Width - 1, 101, strsize.Width, 12)
                     gr.DrawString("OVLD", DMMDisplayFontSmall, Brushes.White, 250 - strsize.Width, 100)
-                ElseIf (ConfigData(BSL_TXBLK) And 15) = 1 Then
+                ElseIf (ConfigData(RANGEMSG) And 15) = ADJRXRANGEMSG Then
                     strsize = gr.MeasureString("RNG", DMMDisplayFontSmall)
                     gr.FillRectangle(Brushes.Black, 250 - strsize.Width - 1, 101, strsize.Width, 12)
                     gr.DrawString("RNG", DMMDisplayFontSmall, Brushes.White, 250 - strsize.Width, 100)
@@ -176,34 +175,34 @@ Partial Module Defs
         End If
 
         ' draw ZTX ohm symbol
-        strsize = gr.MeasureString(ZStrings(GetZMode(7)), DMMDisplayFontSmall)
+        strsize = gr.MeasureString(ZStrings(GetZMode(ZTX)), DMMDisplayFontSmall)
         ' The transmit impedance label moves with the mode so it lands on the matching diagram.
-        If testmode = &H38 Then
+        If testmode = LCL Then
             x_ofs_tmp = 110 : y_ofs = 75
         Else
-            If testmode And 4 Then
+            If testmode And BRIDGEMODE Then
                 x_ofs_tmp = 132 : y_ofs = 105
             Else
                 x_ofs_tmp = 60 : y_ofs = 90
             End If
         End If
-        If ZStrings(GetZMode(7)) = "TN12" Then
-            gr.DrawString(ZStrings(GetZMode(7)), DMMDisplayFontSmall, Brushes.Black, 0 + x_ofs_tmp + 10 - strsize.Width, 0 + y_ofs)
+        If ZStrings(GetZMode(ZTX)) = "TN12" Then
+            gr.DrawString(ZStrings(GetZMode(ZTX)), DMMDisplayFontSmall, Brushes.Black, LCD_X_OFS + x_ofs_tmp + 10 - strsize.Width, LCD_Y_OFS + y_ofs)
         Else
-            gr.DrawString(ZStrings(GetZMode(7)), DMMDisplayFontSmall, Brushes.Black, 0 + x_ofs_tmp - strsize.Width, 0 + y_ofs)
-            Call drawOhmRegular(0 + x_ofs_tmp, 0 + y_ofs, 0, gr)
+            gr.DrawString(ZStrings(GetZMode(ZTX)), DMMDisplayFontSmall, Brushes.Black, LCD_X_OFS + x_ofs_tmp - strsize.Width, LCD_Y_OFS + y_ofs)
+            Call drawOhmRegular(LCD_X_OFS + x_ofs_tmp, LCD_Y_OFS + y_ofs, 0, gr)
 
         End If
 
-        TestSaveString = TestSaveString & "ZTX," & ZStrings(GetZMode(7)) & " Ohm" & vbNewLine
+        TestSaveString = TestSaveString & "ZTX," & ZStrings(GetZMode(ZTX)) & " Ohm" & vbNewLine
 
         TestSaveString = TestSaveString & "Tx"
         ' Tx shows OFF when transmit is off or the mode is &H21 or &H31, provided the mode is not
         ' bridging (unless TDR) and is neither &H38 nor &H30.
-        If ((ConfigData(10) = OFF Or testmode = &H21 Or testmode = &H31) And ((testmode And 4) = OFF Or testmode = TDRValue) And (testmode <> &H38) And (testmode <> &H30)) Then
+        If ((ConfigData(TXSOURCE) = OFF Or testmode = PSD Or testmode = FEXTALK) And ((testmode And BRIDGEMODE) = 0 Or testmode = TDRValue) And (testmode <> LCL) And (testmode <> NEXTALK)) Then
             gr.DrawString("OFF", DMMDisplayFontSmall, Brushes.Black, 45, 140)
             TestSaveString = TestSaveString & ",OFF" & vbNewLine
-        ElseIf ConfigData(10) = G227TEL And (testmode And 4) = OFF And (testmode <> &H38) Then
+        ElseIf ConfigData(TXSOURCE) = G227TEL And (testmode And BRIDGEMODE) = 0 And (testmode <> LCL) Then
             gr.DrawString("G227 TEL", DMMDisplayFontSmall, Brushes.Black, 40, 140)
             TestSaveString = TestSaveString & ", G227TEL" & vbNewLine
         Else
@@ -212,7 +211,7 @@ Partial Module Defs
             gr.DrawString(FormatStr, DMMDisplayFontSmall, Brushes.Black, 64 - strsize.Width, 140)
             TestSaveString = TestSaveString & "Freq," & Regex.Replace(FormatStr, ",", "") & " kHz" & vbNewLine
             gr.DrawString("kHz", DMMDisplayFontSmall, Brushes.Black, 64, 140)
-            If ((testmode And 4) = OFF) Then
+            If ((testmode And BRIDGEMODE) = 0) Then
                 ' TxLevel is in hundredths of a dBm: -1000 shows "-10.00".
                 FormatStr = VB6.Format(TxLevel / 100, "0.00")
                 strsize = gr.MeasureString(FormatStr, DMMDisplayFontSmall)
@@ -224,11 +223,11 @@ Partial Module Defs
 
 
 
-        If (ConfigData(0) And &H20) Then
+        If (ConfigData(MEASMODE) And DSPMODE) Then
             ' Here only filter code 2 exactly counts as centre-frequency mode.
             If Num_X_Values = 240 Then
                 ' if using MID RES
-                ShowCenterFreq = (ConfigData(13) = 2)
+                ShowCenterFreq = (ConfigData(FILTER) = 2)
             Else
                 ShowCenterFreq = (CenterFreq > 0)
             End If
@@ -263,7 +262,7 @@ Partial Module Defs
             ' Recomputed with the bit-mask rule, replacing the value used for the level row above.
             If Num_X_Values = 240 Then
                 ' if using MID RES
-                ShowCenterFreq = (ConfigData(13) And &HFE)
+                ShowCenterFreq = (ConfigData(FILTER) And &HFE)
             Else
                 ShowCenterFreq = (CenterFreq > 0)
             End If
@@ -284,8 +283,8 @@ Partial Module Defs
 
             ' ConfigData(31) picks the secondary reading: 1 THD in percent, 2 S/N, 3 S/ND, any
             ' other non-zero value SFR. Zero shows none.
-            If ConfigData(31) <> 0 Then
-                If ConfigData(31) = 1 Then
+            If ConfigData(DISTORTION) <> 0 Then
+                If ConfigData(DISTORTION) = THD Then
                     testmode_str = "%"
                 Else
                     testmode_str = "dB"
@@ -293,7 +292,7 @@ Partial Module Defs
                 strsize = gr.MeasureString(testmode_str, DMMDisplayPSmall)
                 gr.DrawString(testmode_str, DMMDisplayPSmall, Brushes.Black, DMM_x_ofs(0), DMM_y_ofs(0) - 10)
                 ' display Level input from buffered meter data
-                If ConfigData(31) = 1 Then
+                If ConfigData(DISTORTION) = THD Then
                     ' DMMMeter(2) is in hundredths of a dB, so the ratio is 10^(-x/2000), times
                     ' 100 for percent: 4000 (40 dB) shows "1.000".
                     testmode_str = VB6.Format(100 * 10 ^ (-DMMMeter(2) / 2000), "0.000")
@@ -303,13 +302,13 @@ Partial Module Defs
 
                 strsize = gr.MeasureString(testmode_str, DMMDisplayFont2)
                 gr.DrawString(testmode_str, DMMDisplayFont2, Brushes.Black, DMM_x_ofs(0) - strsize.Width, DMM_y_ofs(0) - 20)
-                If ConfigData(31) <> 0 Then
+                If ConfigData(DISTORTION) <> 0 Then
 
-                    If ConfigData(31) = 2 Then
+                    If ConfigData(DISTORTION) = SNR Then
                         FormatStr = "S/N"
-                    ElseIf ConfigData(31) = 3 Then
+                    ElseIf ConfigData(DISTORTION) = SINAD Then
                         FormatStr = "S/ND"
-                    ElseIf ConfigData(31) = 1 Then
+                    ElseIf ConfigData(DISTORTION) = THD Then
                         FormatStr = "THD"
                     Else
                         FormatStr = "SFR"
@@ -317,30 +316,30 @@ Partial Module Defs
                     strsize = gr.MeasureString(FormatStr, DMMDisplayPSmall)
                     gr.DrawString(FormatStr, DMMDisplayPSmall, Brushes.Black, DMM_x_ofs(0), DMM_y_ofs(0) - 14 - 10)
                 End If
-                TestSaveString = TestSaveString & FormatStr & IIf(ConfigData(31) = 1, "(%),", "(dB),") & testmode_str & vbNewLine
+                TestSaveString = TestSaveString & FormatStr & IIf(ConfigData(DISTORTION) = THD, "(%),", "(dB),") & testmode_str & vbNewLine
             End If
 
 
             ' testmode_str is passed ByRef and comes back holding the unit ("uV", "mV" or "V"),
             ' which is then drawn as the label. ZStrings(ConfigData(6)) picks the reference
             ' impedance.
-            If ConfigData(0) = &H60 Then
+            If ConfigData(MEASMODE) = &H60 Then
 
                 If Num_X_Values = 240 Then
                     ' if using MID RES
-                    ShowCenterFreq = (ConfigData(13) = 2)
+                    ShowCenterFreq = (ConfigData(FILTER) = 2)
                 Else
                     ShowCenterFreq = (CenterFreq > 0)
                 End If
 
                 If ShowCenterFreq Then
                     If AFCEnabled Then
-                        FormatStr = formatdB2mv(testmode_str, DMMMeter(2), ZStrings(ConfigData(6)))
+                        FormatStr = formatdB2mv(testmode_str, DMMMeter(2), ZStrings(ConfigData(ZRTX)))
                     Else
-                        FormatStr = formatdB2mv(testmode_str, DMMMeter(1), ZStrings(ConfigData(6)))
+                        FormatStr = formatdB2mv(testmode_str, DMMMeter(1), ZStrings(ConfigData(ZRTX)))
                     End If
                 Else
-                    FormatStr = formatdB2mv(testmode_str, DMMMeter(0), ZStrings(ConfigData(6)))
+                    FormatStr = formatdB2mv(testmode_str, DMMMeter(0), ZStrings(ConfigData(ZRTX)))
                 End If
                 strsize = gr.MeasureString(FormatStr, DMMDisplayFont2)
                 gr.DrawString(FormatStr, DMMDisplayFont2, Brushes.Black, DMM_x_ofs(0) - strsize.Width, DMM_y_ofs(0) - 20)
@@ -356,15 +355,15 @@ Partial Module Defs
         Else
             ' -1 in DMMMeter(0) means no reading, and nothing is drawn in this branch.
             If DMMMeter(0) <> -1 Then
-                If ConfigData(0) = &H41 Then
+                If ConfigData(MEASMODE) = DMM_VOLTAGE Then
                     ' display Selective meter data that is sent from the CPU regardless
                     ' of center frequency. 
-                    x_ofs_tmp = DMMMeter(0) Mod FLASHRECORDER_START
+                    x_ofs_tmp = DMMMeter(0) Mod 65536
                     ' DMMMeter(0) packs two readings as high * 65536 + signed low. Mod keeps the
                     ' low 16 bits and values above 32767 are sign-extended: 261608 Mod 65536 =
                     ' 65000, minus 65536 gives -536, shown as -5.36 VDC.
                     If x_ofs_tmp > 32767 Then
-                        x_ofs_tmp = x_ofs_tmp - FLASHRECORDER_START
+                        x_ofs_tmp = x_ofs_tmp - 65536
                     End If
                     FormatStr = VB6.Format(x_ofs_tmp / 100, "0.00")
                     strsize = gr.MeasureString(FormatStr, DMMDisplayFont2)
@@ -377,7 +376,7 @@ Partial Module Defs
                     ' Dividing with / and storing in an Integer rounds to nearest. This recovers
                     ' the high half when the low half was stored signed: 261608 / 65536 = 3.99
                     ' gives 4, where truncating would give 3.
-                    x_ofs_tmp = (DMMMeter(0) / (FLASHRECORDER_START))
+                    x_ofs_tmp = (DMMMeter(0) / (65536))
                     FormatStr = VB6.Format(x_ofs_tmp / 100, "0.00")
                     strsize = gr.MeasureString(FormatStr, DMMDisplayFont2)
                     gr.DrawString(FormatStr, DMMDisplayFont2, Brushes.Black, DMM_x_ofs(2) + 32 - strsize.Width, DMM_y_ofs(2) - 20)
@@ -386,11 +385,11 @@ Partial Module Defs
                     gr.DrawString(" VAC", DMMDisplayPSmall, Brushes.Black, DMM_x_ofs(2) + 32, DMM_y_ofs(2) - 10)
                     TestSaveString = TestSaveString & TerminalStrings(0) & " (VAC)," & FormatStr & vbNewLine
 
-                ElseIf ConfigData(0) = &H47 Then ' capacitance test
+                ElseIf ConfigData(MEASMODE) = DMM_IMPEDANCE Then ' capacitance test
                     ' The high half is the resistance in ohms, shown in kOhm and rounded as in the
                     ' voltage test. 9999 is drawn with ">" as out of range. Below 500 the reading
                     ' gets the "s" suffix, otherwise "p".
-                    x_ofs_tmp = (DMMMeter(0) / (FLASHRECORDER_START))
+                    x_ofs_tmp = (DMMMeter(0) / (65536))
                     FormatStr = VB6.Format(x_ofs_tmp / 1000, "0.000")
                     If (x_ofs_tmp = 9999) Then
                         FormatStr = ">" & FormatStr
@@ -410,7 +409,7 @@ Partial Module Defs
                     strsize = gr.MeasureString(testmode_str, DMMDisplayPSmall)
                     gr.DrawString(" " & testmode_str, DMMDisplayPSmall, Brushes.Black, DMM_x_ofs(0), DMM_y_ofs(0) - 10)
                     ' show capacitance measurement
-                    x_ofs_tmp = DMMMeter(0) Mod FLASHRECORDER_START
+                    x_ofs_tmp = DMMMeter(0) Mod 65536
                     ' The low half is the capacitance in thousandths of a uF: 9999 gets ">" and 1
                     ' gets "<". Its s/p suffix uses its own value, not the resistance.
                     FormatStr = VB6.Format(x_ofs_tmp / 1000, "0.000")

@@ -95,7 +95,7 @@ Partial Module Defs
 
         Try
             obj.lblToolStrip.Text = "Connecting..."
-            TxPCEEPROMCMD(obj, EEPROMREADCMD, &H1803, 2) ' Get Serial Number
+            TxPCEEPROMCMD(obj, EEPROMREADCMD, E2P_SERIALNO, 2) ' Get Serial Number
             ' Little-endian 16-bit serial: RxData(0)=&H34, RxData(1)=&H12 gives 4660, so
             ' "A51T4660". 42 is padded to "A51T0042".
             LT51SerialNo = "A51T" & VB6.Format(RxData(1) * 256 + RxData(0), "0000")
@@ -120,10 +120,10 @@ Partial Module Defs
             LT51DSPRev = ""
             LT51DSPDate = ""
             ' Bytes 16 to 31 hold the DSP version in the same 3 + 13 layout.
-            For n = BSL_TXPWORD To BSL_TXPWORD + 15
+            For n = 16 To 31
 
                 obj.lblToolStrip.Text = obj.lblToolStrip.Text & Chr(RxData(n))
-                If n < BSL_TXPWORD + 3 Then
+                If n < 19 Then
                     LT51DSPRev = LT51DSPRev & Chr(RxData(n))
                 Else
                     LT51DSPDate = LT51DSPDate & Chr(RxData(n))
@@ -225,7 +225,7 @@ Partial Module Defs
             End If
 
         Catch ex As Exception
-            parseTXTFile = &HA0
+            parseTXTFile = BSL_NAK
             Throw
         Finally
             FileClose(1)
@@ -239,7 +239,7 @@ Partial Module Defs
             ' An empty block is skipped. This covers the first "@" line, before any data is
             ' loaded.
             If bytes > 0 Then
-                If Action = 0 Then ' upload to Flash Memory
+                If Action = PROGRAM Then ' upload to Flash Memory
                     PacketsProcessed = 0
                     ' Each failed send waits 1 s. After 10 failures the user is asked: Abort stops
                     ' the upload, Retry or Ignore starts another 10 tries.
@@ -253,7 +253,7 @@ Partial Module Defs
                             PacketsProcessed = 0
                         End If
                     Loop
-                ElseIf Action = 1 Then ' compare RAM with File HEX data
+                ElseIf Action = VERIFY Then ' compare RAM with File HEX data
                     If BSLTxRx(obj, BSL_RXBLK, addr, bytes) <> BSL_ACK Then
                         Throw New LT51Exception(" RXBLK Error !!")
                     End If

@@ -27,10 +27,10 @@ Partial Module Defs
     ''' </summary>
     Function ClipPoint(ByRef p As Short) As Short
         ' to stay in bounds
-        If p < 36 Then
-            Return 36
-        ElseIf p > (Num_Y_Values + 36) + 0 Then
-            Return (Num_Y_Values + 36) + 0
+        If p < GRAPH_Y_OFS Then
+            Return GRAPH_Y_OFS
+        ElseIf p > Num_Y_Values + GRAPH_Y_OFS Then
+            Return Num_Y_Values + GRAPH_Y_OFS
         End If
         Return p
     End Function
@@ -39,14 +39,14 @@ Partial Module Defs
         Try
             gr.TextRenderingHint = System.Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit
             ' An empty test name draws nothing. ConfigData must hold at least one byte.
-            If FindTestString(ConfigData(0)) <> "" Then
+            If FindTestString(ConfigData(MEASMODE)) <> "" Then
                 ' The &H40 bit of the first config byte picks the meter view (2) over the graph
                 ' view (4).
-                If (ConfigData(0) And FLASHCOUNT_OFS) Then
-                    LCDDisplay = 2
+                If (ConfigData(MEASMODE) And DMMMODE) Then
+                    LCDDisplay = LCDDMMDISPLAY
                     showDMMData(gr)
                 Else
-                    LCDDisplay = 4
+                    LCDDisplay = LCDCRODISPLAY
                     ShowGraphData(gr)
                 End If
             End If
@@ -58,7 +58,7 @@ Partial Module Defs
     Public Sub paint_LCDScreen(ByVal gr As Graphics)
         Try
             gr.TextRenderingHint = System.Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit
-            If LCDDisplay = 3 Or LCDDisplay = 5 Then
+            If LCDDisplay = LCDGRAPHDISPLAY Or LCDDisplay = LCDRECORDERDISPLAY Then
                 enableGraphControls()
             Else
                 disableGraphControls()
@@ -73,15 +73,15 @@ Partial Module Defs
             frmLT51View.optDateDisplay.Visible = False
             frmLT51View.optTimerDisplay.Visible = False
             ' Controls were hidden above so that each branch only re-shows its own.
-            If LCDDisplay = 1 And UploadScreenBytes > 0 Then
+            If LCDDisplay = LCDSCREENDISPLAY And UploadScreenBytes > 0 Then
                 showScreenData(gr)
-            ElseIf LCDDisplay = 2 Then
+            ElseIf LCDDisplay = LCDDMMDISPLAY Then
                 frmLT51View.btnSaveTest.Visible = True
                 showDMMData(gr)
-            ElseIf LCDDisplay = 3 Then
+            ElseIf LCDDisplay = LCDGRAPHDISPLAY Then
                 frmLT51View.btnSaveTest.Visible = True
                 ShowGraphData(gr)
-            ElseIf LCDDisplay = 5 Then
+            ElseIf LCDDisplay = LCDRECORDERDISPLAY Then
                 frmLT51View.btnSaveTest.Visible = True
                 ' zoom buttons only for recorder graph
                 frmLT51View.btnZoomIn.Visible = True

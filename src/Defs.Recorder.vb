@@ -54,8 +54,8 @@ Partial Module Defs
         updateLT51ConfigInfo(gr)
         updateTXSTATUSInfo(gr)
 
-        gr.FillRectangle(Brushes.Black, 256, 225, FLASHCOUNT_OFS, 15)
-        gr.FillRectangle(Brushes.Black, 256, 0, FLASHCOUNT_OFS, BSL_ERASE)
+        gr.FillRectangle(Brushes.Black, 256, 225, 64, 15)
+        gr.FillRectangle(Brushes.Black, 256, 0, 64, 22)
 
         ' Start each bound at the opposite end of the Int16/100 range, so the first sample
         ' replaces both.
@@ -93,22 +93,22 @@ Partial Module Defs
         RecgraphPen = New Pen(Color.Black)
         RecgraphPen.DashStyle = Drawing2D.DashStyle.Dot
         For i = 0 To 4
-            gr.DrawLine(RecgraphPen, BSL_MASSERASE, 36 + i * 40, 280, 36 + i * 40)
+            gr.DrawLine(RecgraphPen, RECGRAPH_X_OFS, RECGRAPH_Y_OFS + i * 40, 280, RECGRAPH_Y_OFS + i * 40)
         Next i
-        gr.FillRectangle(Brushes.White, BSL_MASSERASE, 36 + Num_Y_Values + 15, 256, 12)
-        gr.DrawRectangle(Pens.Blue, BSL_MASSERASE, 36 + Num_Y_Values + 15, 256, 12)
+        gr.FillRectangle(Brushes.White, RECGRAPH_X_OFS, RECGRAPH_Y_OFS + Num_Y_Values + 15, 256, 12)
+        gr.DrawRectangle(Pens.Blue, RECGRAPH_X_OFS, RECGRAPH_Y_OFS + Num_Y_Values + 15, 256, 12)
 
         ' Scroll indicator: the visible window's place in the whole record, scaled to 256 px. With
         ' 1024 results, start 256 and scale 2, it is drawn at x=88 and is 128 px wide.
         ' NumRecorderResults must be nonzero here.
-        gr.FillRectangle(Brushes.Blue, 24 + RecGraphXStart * 256 \ NumRecorderResults, 36 + Num_Y_Values + 15, RecGraphXScale * 256 * 256 \ NumRecorderResults, 12)
+        gr.FillRectangle(Brushes.Blue, RECGRAPH_X_OFS + RecGraphXStart * 256 \ NumRecorderResults, RECGRAPH_Y_OFS + Num_Y_Values + 15, RecGraphXScale * 256 * 256 \ NumRecorderResults, 12)
 
-        gr.DrawRectangle(Pens.Black, 23, 36, 257, Num_Y_Values)
+        gr.DrawRectangle(Pens.Black, 23, RECGRAPH_Y_OFS, 257, Num_Y_Values)
         ' Erases the previous marker in white. It is then remembered so the next redraw can erase
         ' this one.
-        gr.DrawLine(Pens.White, OldMkrPos, 36, OldMkrPos, 36 + Num_Y_Values)
+        gr.DrawLine(Pens.White, OldMkrPos, RECGRAPH_Y_OFS, OldMkrPos, RECGRAPH_Y_OFS + Num_Y_Values)
         RecgraphPen.DashStyle = Drawing2D.DashStyle.Dash
-        gr.DrawLine(RecgraphPen, MkrPos, 36, MkrPos, 36 + Num_Y_Values)
+        gr.DrawLine(RecgraphPen, MkrPos, RECGRAPH_Y_OFS, MkrPos, RECGRAPH_Y_OFS + Num_Y_Values)
 
 
         OldMkrPos = MkrPos
@@ -125,10 +125,10 @@ Partial Module Defs
             gr.DrawString(Tmp, SmallFont, Brushes.Black, 280, 29 + i * 40)
             YVal = YVal - (40 / yscale)
         Next i
-        gr.DrawString(DisplayDateTime(StartYear, StartMonth, StartDay, RecGraphXStart * RecSamplingInterval(ConfigData(36))), SmallFont, Brushes.Black, 24, 36 + Num_Y_Values)
-        Tmp = DisplayDateTime(StartYear, StartMonth, StartDay, (RecGraphXStart + RecGraphXScale * 256) * RecSamplingInterval(ConfigData(36)))
+        gr.DrawString(DisplayDateTime(StartYear, StartMonth, StartDay, RecGraphXStart * RecSamplingInterval(ConfigData(RECINTERVAL))), SmallFont, Brushes.Black, RECGRAPH_X_OFS, RECGRAPH_Y_OFS + Num_Y_Values)
+        Tmp = DisplayDateTime(StartYear, StartMonth, StartDay, (RecGraphXStart + RecGraphXScale * 256) * RecSamplingInterval(ConfigData(RECINTERVAL)))
         sz = gr.MeasureString(Tmp, SmallFont)
-        gr.DrawString(Tmp, SmallFont, Brushes.Black, 280 - sz.Width, 36 + Num_Y_Values)
+        gr.DrawString(Tmp, SmallFont, Brushes.Black, 280 - sz.Width, RECGRAPH_Y_OFS + Num_Y_Values)
 
         For i = 0 To 255
             If RecGraphXStart + RecGraphXScale * i < NumRecorderResults Then
@@ -136,8 +136,8 @@ Partial Module Defs
                 ' each column reads a whole Int16. Screen y grows downward, so the value is
                 ' subtracted from Num_Y_Values.
                 YVal = Num_Y_Values - ((BitConverter.ToInt16(RecResultArray, ((2 * (RecGraphXStart + RecGraphXScale * i)) \ 2) * 2) / 100) - ymin) * yscale
-                x1 = &H18 + i
-                y1 = 36 + YVal
+                x1 = RECGRAPH_X_OFS + i
+                y1 = RECGRAPH_Y_OFS + YVal
             Else
                 y1 = 0
             End If
@@ -145,9 +145,9 @@ Partial Module Defs
             ' The last column has no right neighbour to join.
             If i < 255 Then
                 If RecGraphXStart + RecGraphXScale * (i + 1) < NumRecorderResults Then
-                    x2 = &H18 + (i + 1)
+                    x2 = RECGRAPH_X_OFS + (i + 1)
                     y2 = Num_Y_Values - ((BitConverter.ToInt16(RecResultArray, ((2 * (RecGraphXStart + RecGraphXScale * (i + 1))) \ 2) * 2) / 100) - ymin) * yscale
-                    y2 = 36 + y2
+                    y2 = RECGRAPH_Y_OFS + y2
                     y2 = ClipPoint(y2)
                 Else
                     y2 = 0

@@ -34,12 +34,12 @@ Partial Module Defs
                 Call gr.DrawRectangle(Pens.Black, 8, 0, 447, 319)
                 ' The header bar width grows with Num_X_Values. The bottom bar uses the same
                 ' width.
-                Call gr.FillRectangle(Brushes.Black, 8, 0, BSL_MASSERASE + Num_X_Values + 88, BSL_ERASE)
-                Call gr.FillRectangle(Brushes.White, 316, 3, 40, BSL_TXPWORD)
+                Call gr.FillRectangle(Brushes.Black, 8, 0, GRAPH_X_OFS + Num_X_Values + 88, 22)
+                Call gr.FillRectangle(Brushes.White, 316, 3, 40, 16)
                 Call gr.DrawRectangle(Pens.Black, 317, 4, 36, 13)
                 Call gr.DrawLine(Pens.Black, 354, 8, 354, 13)
                 Call drawLogo(0, 0, gr)
-                Call gr.FillRectangle(Brushes.Black, 8, 306, BSL_MASSERASE + Num_X_Values + 88, 13)
+                Call gr.FillRectangle(Brushes.Black, 8, 306, GRAPH_X_OFS + Num_X_Values + 88, 13)
                 '
                 Call gr.FillRectangle(Brushes.White, 360, 0, 95, 319)
             Else
@@ -47,12 +47,12 @@ Partial Module Defs
                 ' starting at x 8.
                 Call gr.FillRectangle(Brushes.White, 0, 0, 319, 239)
                 Call gr.DrawRectangle(Pens.Black, 0, 0, 319, 239)
-                Call gr.FillRectangle(Brushes.Black, 0, 0, BSL_MASSERASE + Num_X_Values, BSL_ERASE)
-                Call gr.FillRectangle(Brushes.White, 212, 3, 40, BSL_TXPWORD)
+                Call gr.FillRectangle(Brushes.Black, 0, 0, GRAPH_X_OFS + Num_X_Values, 22)
+                Call gr.FillRectangle(Brushes.White, 212, 3, 40, 16)
                 Call gr.DrawRectangle(Pens.Black, 213, 4, 36, 13)
                 Call gr.DrawLine(Pens.Black, 250, 8, 250, 13)
                 Call drawLogo(0, 0, gr)
-                Call gr.FillRectangle(Brushes.Black, 0, 226, BSL_MASSERASE + Num_X_Values, 13)
+                Call gr.FillRectangle(Brushes.Black, 0, 226, GRAPH_X_OFS + Num_X_Values, 13)
 
             End If
             '
@@ -102,9 +102,9 @@ Partial Module Defs
                                 ' hex digits. Y is the row below the glyph: rows run from Y -
                                 ' fontY to Y - 1. For example, Y 20 and fontY 8 give rows 12 to
                                 ' 19.
-                                CurrentY = 0 + CUShort("&H" + myHex(UploadScreenData(usPtr + 4)) + myHex(UploadScreenData(usPtr + 5))) - fontY - 1
+                                CurrentY = LCD_Y_OFS + CUShort("&H" + myHex(UploadScreenData(usPtr + 4)) + myHex(UploadScreenData(usPtr + 5))) - fontY - 1
                             Else
-                                CurrentY = (0 + UploadScreenData(usPtr + 4)) - fontY - 1
+                                CurrentY = (LCD_Y_OFS + UploadScreenData(usPtr + 4)) - fontY - 1
                             End If
                             '
                             '
@@ -164,12 +164,12 @@ Partial Module Defs
 
                             ' In this record Y is the top row and drawing moves downward. Data is
                             ' row-ordered, with fontChar bytes per row.
-                            CurrentY = 0 + CUShort("&H" + myHex(UploadScreenData(usPtr + 4)) + myHex(UploadScreenData(usPtr + 5)))
+                            CurrentY = LCD_Y_OFS + CUShort("&H" + myHex(UploadScreenData(usPtr + 4)) + myHex(UploadScreenData(usPtr + 5)))
                             fontPtr = usPtr + 6         ' Skip the headers and start of font data
                         Else
                             If (usPtr + (fontY * fontChar) + 4 > UploadScreenBytes - 1) Then Throw New LT51Exception("Error:  Insufficient BIGFONT bytes")
 
-                            CurrentY = 0 + UploadScreenData(usPtr + 4)
+                            CurrentY = LCD_Y_OFS + UploadScreenData(usPtr + 4)
                             fontPtr = usPtr + 5         ' Skip the headers and start of font data
                         End If
 
@@ -219,11 +219,11 @@ Partial Module Defs
                         ' Image rows are stored bottom row first. Drawing starts at Y + fontY - 1
                         ' and moves up, so Y 100 and fontY 16 put the first data row at 115 and
                         ' the last at 100.
-                        CurrentY = 0 + (UploadScreenData(usPtr + 4) + fontY) - 1        ' Y start
+                        CurrentY = LCD_Y_OFS + (UploadScreenData(usPtr + 4) + fontY) - 1        ' Y start
                         '
                         For i = 0 To fontY - 1              ' To each row in the font, i = row
                             '
-                            CurrentX = 0 + (UploadScreenData(usPtr + 3) * 8) - 1
+                            CurrentX = LCD_X_OFS + (UploadScreenData(usPtr + 3) * 8) - 1
                             For x = 0 To fontChar - 1               ' for each column in the font, x= column
                                 fontByte = UploadScreenData(fontPtr)
                                 For mask = 7 To 0 Step -1  ' for each column in the font 1 byte (8 bits) = 8 pixels
@@ -250,7 +250,7 @@ Partial Module Defs
                         usPtr = usPtr + (fontChar * fontY) + 5   ' point to the next command
                         '
                     Case 4
-                        Dim frmX, toX, fx, fy As Short
+                        Dim frmX, toX, frmY, toY As Short
                         '
                         ' Draw the Stat Test Graph
                         '
@@ -259,32 +259,32 @@ Partial Module Defs
                             If TFTDisplay Then
                                 frmX = 72 + (i - 1)
                                 ' Screen Y grows downward, so subtracting the sample from
-                                ' Num_Y_Values puts larger samples higher. FLASHCOUNT_OFS then
+                                ' Num_Y_Values puts larger samples higher. Adding 64 then
                                 ' shifts the plot down. For example, Num_Y_Values 100 and sample
                                 ' 30 give 70 + 64 = 134.
-                                fx = (Num_Y_Values) - UploadScreenData(usPtr + i)
-                                fx = FLASHCOUNT_OFS + fx
+                                frmY = (Num_Y_Values) - UploadScreenData(usPtr + i)
+                                frmY = 64 + frmY
                                 ' Each sample is joined to the next one. The last sample has no
                                 ' successor, so Num_X_Values - 1 segments are drawn.
                                 If i < Num_X_Values Then
                                     toX = 72 + i
-                                    fy = (Num_Y_Values) - UploadScreenData((usPtr + i) + 1)
-                                    fy = FLASHCOUNT_OFS + fy
+                                    toY = (Num_Y_Values) - UploadScreenData((usPtr + i) + 1)
+                                    toY = 64 + toY
                                     '
-                                    Call gr.DrawLine(Pens.Black, frmX, fx, toX, fy)
+                                    Call gr.DrawLine(Pens.Black, frmX, frmY, toX, toY)
                                 End If
                             Else
-                                frmX = BSL_MASSERASE + (i - 1)
-                                fx = (Num_Y_Values) - UploadScreenData(usPtr + i)
+                                frmX = GRAPH_X_OFS + (i - 1)
+                                frmY = (Num_Y_Values) - UploadScreenData(usPtr + i)
                                 ' On the mono layout the offset is 36, so Num_Y_Values 100 and
                                 ' sample 30 give 106.
-                                fx = 36 + fx
+                                frmY = GRAPH_Y_OFS + frmY
                                 If i < Num_X_Values Then
-                                    toX = BSL_MASSERASE + i
-                                    fy = (Num_Y_Values) - UploadScreenData((usPtr + i) + 1)
-                                    fy = 36 + fy
+                                    toX = GRAPH_X_OFS + i
+                                    toY = (Num_Y_Values) - UploadScreenData((usPtr + i) + 1)
+                                    toY = GRAPH_Y_OFS + toY
                                     '
-                                    Call gr.DrawLine(Pens.Black, frmX, fx, toX, fy)
+                                    Call gr.DrawLine(Pens.Black, frmX, frmY, toX, toY)
                                 End If
                             End If
                         Next i
@@ -292,23 +292,20 @@ Partial Module Defs
                         usPtr = usPtr + Num_X_Values + 1
                         '
                     Case 2, 3                        ' LINE = 10 bytes, COMMENT = 9 bytes
-                        Dim size As New Pen(Color.Black)
                         Dim lineX1, lineY1, lineX2, lineY2 As Short
-
-                        size.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot
 
                         '
                         ' Doing a line, box or Fill
                         '
                         If TFTDisplay Then
                             '
-                            lineX1 = 0 + CUShort("&H" + myHex(UploadScreenData(usPtr + 1)) + myHex(UploadScreenData(usPtr + 2)))
+                            lineX1 = LCD_X_OFS + CUShort("&H" + myHex(UploadScreenData(usPtr + 1)) + myHex(UploadScreenData(usPtr + 2)))
                             ' A TFT line or box record holds X1, Y1, X2 and Y2 as two bytes each
                             ' (first byte high-order), the style at +9 and the colour at +10: 11
                             ' bytes in all.
-                            lineY1 = 0 + CUShort("&H" + myHex(UploadScreenData(usPtr + 3)) + myHex(UploadScreenData(usPtr + 4)))
-                            lineX2 = 0 + CUShort("&H" + myHex(UploadScreenData(usPtr + 5)) + myHex(UploadScreenData(usPtr + 6)))
-                            lineY2 = 0 + CUShort("&H" + myHex(UploadScreenData(usPtr + 7)) + myHex(UploadScreenData(usPtr + 8)))
+                            lineY1 = LCD_Y_OFS + CUShort("&H" + myHex(UploadScreenData(usPtr + 3)) + myHex(UploadScreenData(usPtr + 4)))
+                            lineX2 = LCD_X_OFS + CUShort("&H" + myHex(UploadScreenData(usPtr + 5)) + myHex(UploadScreenData(usPtr + 6)))
+                            lineY2 = LCD_Y_OFS + CUShort("&H" + myHex(UploadScreenData(usPtr + 7)) + myHex(UploadScreenData(usPtr + 8)))
                             '
                             If UploadScreenData(usPtr + 10) = 0 Then
                                 ' Fill with white = erase
@@ -369,10 +366,10 @@ Partial Module Defs
                                             Loop
                                         Else
                                             Call gr.DrawLine(Pens.Black, lineX1, lineY1, lineX2, lineY2)
-                                            ' A solid horizontal line from BSL_MASSERASE to 256 is
+                                            ' A solid horizontal line from GRAPH_X_OFS to 256 is
                                             ' remembered so the Finally can draw it again on top.
                                             ' Only the last such line is kept.
-                                            If lineX1 = BSL_MASSERASE And lineX2 = 256 Then
+                                            If lineX1 = GRAPH_X_OFS And lineX2 = 256 Then
                                                 lastLine = lineY1
                                             End If
                                             CurrentX = minPt(lineX1, lineX2) + 1            'Point(s) to draw the dot or dash
@@ -404,15 +401,15 @@ Partial Module Defs
                             'Non TFT Display
                             '
                             '
-                            lineX1 = 0 + CUShort("&H" + myHex(UploadScreenData(usPtr + 1)) + myHex(UploadScreenData(usPtr + 2)))
+                            lineX1 = LCD_X_OFS + CUShort("&H" + myHex(UploadScreenData(usPtr + 1)) + myHex(UploadScreenData(usPtr + 2)))
                             ' A mono record holds each X in two bytes and each Y in one byte, the
                             ' style at +7 and the colour at +8: 9 bytes in all. Only the first
                             ' three bytes were checked at the loop top. Reading past the end
                             ' raises IndexOutOfRangeException, which the Catch handles like any
                             ' other error.
-                            lineY1 = 0 + UploadScreenData(usPtr + 3)
-                            lineX2 = 0 + CUShort("&H" + myHex(UploadScreenData(usPtr + 4)) + myHex(UploadScreenData(usPtr + 5)))
-                            lineY2 = 0 + UploadScreenData(usPtr + 6)
+                            lineY1 = LCD_Y_OFS + UploadScreenData(usPtr + 3)
+                            lineX2 = LCD_X_OFS + CUShort("&H" + myHex(UploadScreenData(usPtr + 4)) + myHex(UploadScreenData(usPtr + 5)))
+                            lineY2 = LCD_Y_OFS + UploadScreenData(usPtr + 6)
                             '
                             If UploadScreenData(usPtr + 8) = 0 Then
                                 ' Fill with white = erase
@@ -462,7 +459,7 @@ Partial Module Defs
                                             Loop
                                         Else
                                             Call gr.DrawLine(Pens.Black, lineX1, lineY1, lineX2, lineY2)
-                                            If lineX1 = BSL_MASSERASE And lineX2 = 256 Then
+                                            If lineX1 = GRAPH_X_OFS And lineX2 = 256 Then
                                                 lastLine = lineY1
                                             End If
                                             CurrentX = minPt(lineX1, lineX2) + 1            'Point(s) to draw the dot or dash
@@ -488,7 +485,6 @@ Partial Module Defs
                         End If
                         '
                         '
-                        Call size.Dispose()
                     Case Else
                         Throw New LT51Exception("Error:  Unrecognised Data type")
                 End Select
@@ -503,28 +499,28 @@ Partial Module Defs
             ' The line is redrawn after all records so that later images or white text pixels
             ' cannot leave gaps in it. lastLine 0 means none, so a line on row 0 is not redrawn.
             If lastLine <> 0 Then
-                Call gr.DrawLine(Pens.Black, BSL_MASSERASE, lastLine, 256, lastLine)
+                Call gr.DrawLine(Pens.Black, GRAPH_X_OFS, lastLine, 256, lastLine)
             End If
             ' The outer frame and panel grid are drawn after all records, even on error, so
             ' records painted over the edges cannot hide them.
             If TFTDisplay Then
                 Call gr.DrawRectangle(Pens.Black, 8, 0, 447, 319)
                 Call gr.DrawLine(Pens.Black, 8, 0, 8, 320)
-                ' On the TFT layout the separator sits 96 right of BSL_MASSERASE + Num_X_Values.
-                Call gr.DrawLine(Pens.Black, BSL_MASSERASE + Num_X_Values + 96, 0, BSL_MASSERASE + Num_X_Values + 96, 319)
+                ' On the TFT layout the separator sits 96 right of GRAPH_X_OFS + Num_X_Values.
+                Call gr.DrawLine(Pens.Black, GRAPH_X_OFS + Num_X_Values + 96, 0, GRAPH_X_OFS + Num_X_Values + 96, 319)
                 Call gr.DrawLine(Pens.Black, 455, 0, 455, 319)
                 For i = 1 To 4
                     ' Four lines at 64, 128, 192 and 256 divide the right-hand panel.
-                    Call gr.DrawLine(Pens.Black, BSL_MASSERASE + Num_X_Values + 96, 0 + (FLASHCOUNT_OFS * i), 455, 0 + (FLASHCOUNT_OFS * i))
+                    Call gr.DrawLine(Pens.Black, GRAPH_X_OFS + Num_X_Values + 96, LCD_Y_OFS + (64 * i), 455, LCD_Y_OFS + (64 * i))
                 Next i
             Else
                 Call gr.DrawRectangle(Pens.Black, 0, 0, 319, 239)
                 Call gr.DrawLine(Pens.Black, 0, 0, 0, 240)
-                Call gr.DrawLine(Pens.Black, BSL_MASSERASE + Num_X_Values, 0, BSL_MASSERASE + Num_X_Values, 239)
+                Call gr.DrawLine(Pens.Black, GRAPH_X_OFS + Num_X_Values, 0, GRAPH_X_OFS + Num_X_Values, 239)
                 Call gr.DrawLine(Pens.Black, 319, 0, 319, 239)
                 For i = 1 To 4
                     ' Four lines at 48, 96, 144 and 192 divide the right-hand panel.
-                    Call gr.DrawLine(Pens.Black, BSL_MASSERASE + Num_X_Values, 0 + (48 * i), 319, 0 + (48 * i))
+                    Call gr.DrawLine(Pens.Black, GRAPH_X_OFS + Num_X_Values, LCD_Y_OFS + (48 * i), 319, LCD_Y_OFS + (48 * i))
                 Next i
             End If
             Call blackPt.Dispose()

@@ -6,8 +6,8 @@ Partial Module Defs
     ''' <summary>
     ''' Each setting-name entry is followed by its option entries. The name's value matches the
     ''' ConfigData slot the code reads for it (MEAS 0, OHMS &amp;HF, DISTORTION &amp;H1F), and
-    ''' each option's value is what that slot holds. Some slots and values come from named
-    ''' constants, so changing one of those constants moves the entries that use it.
+    ''' each option's value is what that slot holds. Some values come from named constants, so
+    ''' changing one of those constants changes the entries that use it.
     ''' </summary>
     Sub InitialiseConfigArrays()
 
@@ -61,44 +61,44 @@ Partial Module Defs
         ConfigString(15) = "HIZ"
         ConfigValue(15) = 0
 
-        ConfigString(BSL_TXPWORD) = "HOOK"
-        ConfigValue(BSL_TXPWORD) = &HB
+        ConfigString(16) = "HOOK"
+        ConfigValue(16) = &HB
         ConfigString(17) = "ONHOOK"
         ConfigValue(17) = 0
-        ConfigString(BSL_TXBLK) = "OFFHOOK"
-        ConfigValue(BSL_TXBLK) = 1
+        ConfigString(18) = "OFFHOOK"
+        ConfigValue(18) = 1
 
         ConfigString(19) = "AUTORANGE"
         ConfigValue(19) = &H11
-        ConfigString(BSL_RXBLK) = "LVLONLY"
-        ConfigValue(BSL_RXBLK) = 1
-        ConfigString(E2P_GRAPH_STARTPAGE) = "LVLBW"
-        ConfigValue(E2P_GRAPH_STARTPAGE) = 2
-        ConfigString(BSL_ERASE) = "TERMINALS"
-        ConfigValue(BSL_ERASE) = 2
+        ConfigString(20) = "LVLONLY"
+        ConfigValue(20) = 1
+        ConfigString(21) = "LVLBW"
+        ConfigValue(21) = 2
+        ConfigString(22) = "TERMINALS"
+        ConfigValue(22) = 2
         ConfigString(23) = "AB"
         ConfigValue(23) = &H0
-        ConfigString(BSL_MASSERASE) = "AG"
-        ConfigValue(BSL_MASSERASE) = 1
+        ConfigString(24) = "AG"
+        ConfigValue(24) = 1
         ConfigString(25) = "BG"
         ConfigValue(25) = 2
-        ConfigString(BSL_LOADPC) = "MEAS"
-        ConfigValue(BSL_LOADPC) = 0
+        ConfigString(26) = "MEAS"
+        ConfigValue(26) = 0
 
         ConfigString(27) = "LEVSPCTM"
         ConfigValue(27) = &H20
         ConfigString(28) = "RLOSS"
         ConfigValue(28) = &H34
         ConfigString(29) = "PSD"
-        ConfigValue(29) = BSL_MEMOFFSET
-        ConfigString(BSL_RXID) = "LCL"
-        ConfigValue(BSL_RXID) = &H38
+        ConfigValue(29) = PSD
+        ConfigString(30) = "LCL"
+        ConfigValue(30) = &H38
         ConfigString(31) = "TDR"
         ConfigValue(31) = &H26
         ConfigString(32) = "LOADCOILS"
         ConfigValue(32) = &H35
-        ConfigString(BSL_MEMOFFSET) = "NEXT"
-        ConfigValue(BSL_MEMOFFSET) = 48
+        ConfigString(33) = "NEXT"
+        ConfigValue(33) = 48
         ConfigString(34) = "FEXT"
         ConfigValue(34) = 49
         ConfigString(35) = "ILOSS"
@@ -139,30 +139,30 @@ Partial Module Defs
         ConfigValue(62) = 2
         ConfigString(63) = "0DB"
         ConfigValue(63) = 3
-        ConfigString(FLASHCOUNT_OFS) = "-10DB"
-        ConfigValue(FLASHCOUNT_OFS) = 4
+        ConfigString(64) = "-10DB"
+        ConfigValue(64) = 4
         ConfigString(65) = "-20DB"
         ConfigValue(65) = 5
         ConfigString(66) = "-30DB"
         ConfigValue(66) = 6
         ConfigString(67) = "-54DB"
         ConfigValue(67) = 7
-        ConfigString(FLASHRESULT_OFS) = "AVERAGING"
-        ConfigValue(FLASHRESULT_OFS) = &H1C
+        ConfigString(68) = "AVERAGING"
+        ConfigValue(68) = &H1C
         ConfigString(69) = "AUTOOFF"
         ConfigValue(69) = 48
         ConfigString(70) = "VERTZOOM"
         ConfigValue(70) = &H13
         ConfigString(71) = "VERTOFS"
-        ConfigValue(71) = BSL_RXBLK
+        ConfigValue(71) = VERTOFS
         ConfigString(72) = "HORIZZOOM"
-        ConfigValue(72) = E2P_GRAPH_STARTPAGE
+        ConfigValue(72) = HORIZZOOM
         ConfigString(73) = "HORIZOFS"
-        ConfigValue(73) = BSL_ERASE
+        ConfigValue(73) = HORIZOFS
         ConfigString(74) = "TDRRANGE"
         ConfigValue(74) = &H17
         ConfigString(75) = "TDRWIDTH"
-        ConfigValue(75) = BSL_MASSERASE
+        ConfigValue(75) = TDRWIDTH
         ConfigString(76) = "MKR"
         ConfigValue(76) = 12
         ConfigString(77) = "DISTORTION"
@@ -171,8 +171,8 @@ Partial Module Defs
         ConfigValue(78) = 2
         ConfigString(79) = "LOOP"
         ConfigValue(79) = 1
-        ConfigString(DMMID_OFS) = "IPNOISETHRES"
-        ConfigValue(DMMID_OFS) = BSL_RXID
+        ConfigString(80) = "IPNOISETHRES"
+        ConfigValue(80) = IPNOISETHRES
         ConfigString(81) = "LOOP"
         ConfigValue(81) = 2
         ConfigString(82) = "FILTER"
@@ -193,12 +193,12 @@ Partial Module Defs
         ConfigValue(98) = 0
         ConfigString(101) = "SINE"
         ConfigValue(101) = 1
-        ConfigString(DISCONNECTCMD) = "G227TEL"
-        ConfigValue(DISCONNECTCMD) = &H2
+        ConfigString(102) = "G227TEL"
+        ConfigValue(102) = &H2
         ConfigString(103) = "RESBW"
         ConfigValue(103) = &H25
-        ConfigString(AG_BOX_Y_MAX) = "FLATTOP"
-        ConfigValue(AG_BOX_Y_MAX) = 0
+        ConfigString(104) = "FLATTOP"
+        ConfigValue(104) = 0
         ConfigString(105) = "HANNING"
         ConfigValue(105) = 1
         ConfigString(106) = "KAISER3"
@@ -213,8 +213,8 @@ Partial Module Defs
         ConfigValue(111) = 9
         ConfigString(112) = "NUMOFAVGS"
         ConfigValue(112) = &H20
-        ConfigString(NUMFLASHRECORDS) = "MTF4KHZ"
-        ConfigValue(NUMFLASHRECORDS) = 3
+        ConfigString(113) = "MTF4KHZ"
+        ConfigValue(113) = 3
         ConfigString(115) = "RINGER"
         ConfigValue(115) = &H2B
         ConfigString(116) = "RECINTERVAL"
@@ -224,19 +224,19 @@ Partial Module Defs
         ConfigString(118) = "RECRUNNING"
         ConfigValue(118) = &H2E
 
-        ConfigString(SLAVECMD) = "CALVDC"
-        ConfigValue(SLAVECMD) = &H27
+        ConfigString(119) = "CALVDC"
+        ConfigValue(119) = &H27
         ConfigString(120) = "IPHASE"
         ConfigValue(120) = &H2
         ConfigString(121) = "QPHASE"
         ConfigValue(121) = &H3
         ConfigString(122) = "SELOSS"
-        ConfigValue(122) = BSL_RXBLK
+        ConfigValue(122) = SELOSS
 
         ConfigString(123) = "BITRATE"
         ConfigValue(123) = &H33
         ConfigString(125) = "MAGZ"
-        ConfigValue(125) = MAGZValue + FLASHCOUNT_OFS
+        ConfigValue(125) = MAGZValue + DMMMODE
 
         ConfigString(127) = "BW25HZ"
         ConfigValue(127) = &H2
@@ -259,18 +259,18 @@ Partial Module Defs
 
         Dim B_Type As Byte
 
-        B_Type = ConfigData(0) And &H7F
+        B_Type = ConfigData(MEASMODE) And &H7F
 
         Select Case True
-            Case B_Type = &H41
+            Case B_Type = DMM_VOLTAGE
                 getYAXISUnits = " VDC"
             Case B_Type = TDRValue
                 getYAXISUnits = " V"
-            Case B_Type = &H42 Or (B_Type And &HBF) = MAGZValue
+            Case B_Type = DMM_RESISTANCE Or (B_Type And &HBF) = MAGZValue
                 getYAXISUnits = " kOhms"
-            Case B_Type = BSL_MEMOFFSET
+            Case B_Type = PSD
                 getYAXISUnits = " dHz"
-            Case B_Type And &HC Or B_Type = &H30 Or B_Type = &H31 Or B_Type = &H32
+            Case B_Type And &HC Or B_Type = NEXTALK Or B_Type = FEXTALK Or B_Type = ILOSS
                 getYAXISUnits = " dB"
             Case TFTDisplay And ConfigData(36)
                 Select Case ConfigData(36)
@@ -294,7 +294,7 @@ Partial Module Defs
         ' If bit &H20 is set, only the low 6 bits are kept; otherwise the low 7 bits are kept.
         ' For example, &H63 becomes &H23 (Impulse Noise), while &HC3 becomes &H43 (Tracing
         ' Tone). LT51Mode is passed ByVal, so the caller's byte is not changed.
-        If (LT51Mode And &H20) Then
+        If (LT51Mode And DSPMODE) Then
             LT51Mode = LT51Mode And &H3F
         Else
             LT51Mode = LT51Mode And &H7F
@@ -302,34 +302,34 @@ Partial Module Defs
 
         Select Case LT51Mode
 
-            Case &H43
+            Case TRACETONE
                 FindTestString = "Tracing Tone"
-            Case &H23
+            Case IPNOISE
                 FindTestString = "Impulse Noise"
-            Case &H20
+            Case LEVSPCTM
                 ' Any nonzero byte in ConfigData(31) counts as True under Option Strict Off.
-                If ConfigData(31) Then
+                If ConfigData(DISTORTION) Then
                     FindTestString = "Distortion"
                 Else
                     FindTestString = "Level Noise"
                 End If
-            Case &H34
+            Case RLOSS
                 FindTestString = "Return Loss"
-            Case &H32
+            Case ILOSS
                 FindTestString = "DE Loss"
-            Case BSL_MEMOFFSET
+            Case PSD
                 FindTestString = "PSD Noise"
-            Case &H35
+            Case LOADCOILS
                 FindTestString = "Load Coils"
-            Case &H38
+            Case LCL
                 FindTestString = "LCL Balance"
-            Case &H28
+            Case OSB
                 FindTestString = "OS Balance"
-            Case &H30
+            Case NEXTALK
                 FindTestString = "NEXT Loss"
-            Case &H31
+            Case FEXTALK
                 FindTestString = "FE X-Talk"
-            Case BSL_RXBLK
+            Case SELOSS
                 FindTestString = "SE Loss"
             Case MAGZValue
                 ' The third character of the revision string decides the name. A string
@@ -341,12 +341,12 @@ Partial Module Defs
                     FindTestString = "Impedance"
                 End If
 
-            Case &H41
+            Case DMM_VOLTAGE
                 FindTestString = "DC/AC Voltage"
-            Case &H42
+            Case DMM_RESISTANCE
                 ' The values 0, 1 and 2 match the INSULATION/LEAKAGE, DCR and RFL option
                 ' entries.
-                Select Case ConfigData(15)
+                Select Case ConfigData(OHMS)
                     Case 0
                         FindTestString = "Insulation"
                     Case 1
@@ -356,11 +356,11 @@ Partial Module Defs
                     Case Else
                         FindTestString = "Resistance"
                 End Select
-            Case &H47
+            Case DMM_IMPEDANCE
                 FindTestString = "AC Impedance"
             Case TDRValue
                 FindTestString = "TDR"
-            Case &H22
+            Case DSLOSS
                 FindTestString = "DSLAM Loss"
             ' Unknown modes give an empty name rather than Nothing.
             Case Else
@@ -413,13 +413,13 @@ Partial Module Defs
                 ' threshold.
                 obj.SerialPortUSB.DiscardInBuffer()
 
-                ' FLASHCOUNT_OFS is used here as a bit mask on the saved mode. Its result
-                ' picks both the reply size the port waits for and the flag sent in byte 5.
-                If SavedTestListMeasMode(Selectedtest) And FLASHCOUNT_OFS Then
+                ' The DMMMODE bit of the saved mode picks both the reply size the port waits for
+                ' and the flag sent in byte 5.
+                If SavedTestListMeasMode(Selectedtest) And DMMMODE Then
                     obj.SerialPortUSB.ReceivedBytesThreshold = 96
                     TxData(5) = 0
                 Else
-                    obj.SerialPortUSB.ReceivedBytesThreshold = CShort(FLASHCOUNT_OFS + Graph_Space)
+                    obj.SerialPortUSB.ReceivedBytesThreshold = RESULT_OFS + Graph_Space
                     TxData(5) = 1
                 End If
 
@@ -486,7 +486,7 @@ Partial Module Defs
 
                 ' List &H2 has a 221-byte reply; every other list is expected to reply with
                 ' 310 bytes.
-                If list = &H2 Then
+                If list = RECORDERLIST Then
                     obj.SerialPortUSB.ReceivedBytesThreshold = 221
                 Else
                     obj.SerialPortUSB.ReceivedBytesThreshold = 310

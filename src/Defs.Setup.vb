@@ -277,7 +277,7 @@ Partial Module Defs
         End If
 
         ' &H37 + 64 = 119 and &H33 + 64 = 115, both within a Byte.
-        ConfigValue(125) = MAGZValue + FLASHCOUNT_OFS  'FLP_MAZEN
+        ConfigValue(125) = MAGZValue + DMMMODE  'FLP_MAZEN
 
         If (Val(Right(LT51MSPDate, 2)) > 18) Then
             Num_X_Values = 240
@@ -310,8 +310,8 @@ Partial Module Defs
             Graph_Space = 512
             ' 240 points: 64 + 512 - 32 = 544 and 64 + 512 - 16 = 560. Otherwise 64 + 480 - 16 =
             ' 528 and 64 + 480 - 2 = 542.
-            GraphID_Ofs = FLASHCOUNT_OFS + Graph_Space - 32
-            DSPValue_Ofs = FLASHCOUNT_OFS + Graph_Space - BSL_TXPWORD
+            GraphID_Ofs = RESULT_OFS + Graph_Space - 32
+            DSPValue_Ofs = RESULT_OFS + Graph_Space - 16
             ' FilterStrings entries 6 to 8 are not written in this branch and keep whatever they
             ' held before.
             FilterStrings(2) = "25 Hz"
@@ -321,8 +321,8 @@ Partial Module Defs
         Else
             MenuWidth = 64
             Graph_Space = 480
-            GraphID_Ofs = FLASHCOUNT_OFS + Graph_Space - BSL_TXPWORD
-            DSPValue_Ofs = FLASHCOUNT_OFS + Graph_Space - 2
+            GraphID_Ofs = RESULT_OFS + Graph_Space - 16
+            DSPValue_Ofs = RESULT_OFS + Graph_Space - 2
             FilterStrings(2) = "C-MSG"
             FilterStrings(3) = "3k LPF"
             FilterStrings(4) = "15k LPF"
@@ -375,10 +375,10 @@ Partial Module Defs
             ConfigValue(62) = 2
             ConfigString(63) = "-6DB"
             ConfigValue(63) = 3
-            ' FLASHCOUNT_OFS is 64, so the gain steps fill config slots 60 to 64 and, in the other
-            ' branches, continue up to 67.
-            ConfigString(FLASHCOUNT_OFS) = "-18DB"
-            ConfigValue(FLASHCOUNT_OFS) = 4
+            ' The gain steps fill config slots 60 to 64 here and, in the other branches, continue up
+            ' to 67.
+            ConfigString(64) = "-18DB"
+            ConfigValue(64) = 4
 
         ElseIf Left(LT51MSPRev, 1) = "3" Or Left(LT51MSPRev, 1) = "4" Then
             ConfigString(60) = "+30DB"
@@ -389,14 +389,14 @@ Partial Module Defs
             ConfigValue(62) = 2
             ConfigString(63) = "-6DB"
             ConfigValue(63) = 3
-            ConfigString(FLASHCOUNT_OFS) = "-18DB"
-            ConfigValue(FLASHCOUNT_OFS) = 4
-            ConfigString(FLASHCOUNT_OFS + 1) = "-30DB"
-            ConfigValue(FLASHCOUNT_OFS + 1) = 5
-            ConfigString(FLASHCOUNT_OFS + 2) = "-42DB"
-            ConfigValue(FLASHCOUNT_OFS + 2) = 6
-            ConfigString(FLASHCOUNT_OFS + 3) = "-54DB"
-            ConfigValue(FLASHCOUNT_OFS + 3) = 7
+            ConfigString(64) = "-18DB"
+            ConfigValue(64) = 4
+            ConfigString(65) = "-30DB"
+            ConfigValue(65) = 5
+            ConfigString(66) = "-42DB"
+            ConfigValue(66) = 6
+            ConfigString(67) = "-54DB"
+            ConfigValue(67) = 7
         Else
             ConfigString(60) = "+30DB"
             ConfigValue(60) = 0
@@ -406,12 +406,12 @@ Partial Module Defs
             ConfigValue(62) = 2
             ConfigString(63) = "0DB"
             ConfigValue(63) = 3
-            ConfigString(FLASHCOUNT_OFS) = "-10DB"
-            ConfigValue(FLASHCOUNT_OFS) = 4
-            ConfigString(FLASHCOUNT_OFS + 1) = "-20DB"
-            ConfigValue(FLASHCOUNT_OFS + 1) = 5
-            ConfigString(FLASHCOUNT_OFS + 2) = "-30DB"
-            ConfigValue(FLASHCOUNT_OFS + 2) = 6
+            ConfigString(64) = "-10DB"
+            ConfigValue(64) = 4
+            ConfigString(65) = "-20DB"
+            ConfigValue(65) = 5
+            ConfigString(66) = "-30DB"
+            ConfigValue(66) = 6
 
         End If
 

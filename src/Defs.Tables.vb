@@ -116,11 +116,8 @@ Partial Module Defs
     ''' Index 0 is January. February is listed as 28 days.
     ''' </summary>
     Public MonthTable() As Byte = {31, 28, 31, 30, 31, 30, 31, 31, 30, 31, 30, 31}
-    ''' <summary>
-    ''' The first entry evaluates to 124.
-    ''' </summary>
-    Public WindowENBW() As Short = {2 * 62, 48, 57, 64, 32}  'effective noise bandwidth in Hz
-    Public WindowPSDBW() As Short = {1880, 1467, 1545, 1593, 1291}  'peak signal detect bandwidth in Hz
+    Public WindowENBW() As Short = {FLATTOPENBW, HANNINGENBW, KAISER3ENBW, HARRISENBW, RECTANGENBW}  'effective noise bandwidth in Hz
+    Public WindowPSDBW() As Short = {FLATTOPPSDBW, HANNINGPSDBW, KAISER3PSDBW, HARRISPSDBW, RECTANGPSDBW}  'peak signal detect bandwidth in Hz
 
     ''' <summary>
     ''' Declared without values, so every frequency point starts at zero until assigned. Each

@@ -348,7 +348,7 @@ Partial Module Defs
     Public Const TXSOURCE As Short = 10
     Public Const HOOK As Short = 11
     Public Const MKR As Short = 12
-    Public Const FILTER_Renamed As Short = 13
+    Public Const FILTER As Short = 13
     Public Const GAUGE As Short = 14
     Public Const OHMS As Short = 15
     Public Const GRAPHMODE As Short = 16

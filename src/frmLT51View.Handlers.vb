@@ -268,7 +268,7 @@ Partial Public Class frmLT51View
             TxLevel = BitConverter.ToInt16(RxData, TXLEVEL_OFS)
             Array.Copy(RxData, CONFIG_OFS, ConfigData, 0, NUM_SAVE_CONFIGS)
             ' The same test TxPCRECALLRESULTCMD makes to choose the record's size.
-            If SavedTestListMeasMode(Selectedtest) And FLASHCOUNT_OFS Then
+            If SavedTestListMeasMode(Selectedtest) And DMMMODE Then
                 For i As Integer = 0 To 2
                     DMMMeter(i) = BitConverter.ToInt32(RxData, RESULT_OFS + 4 * i)
                 Next
@@ -278,7 +278,7 @@ Partial Public Class frmLT51View
                     GraphData(i) = BitConverter.ToInt16(RxData, RESULT_OFS + 2 * i)
                 Next
                 For i As Integer = 0 To 2
-                    DMMMeter(i) = If(DSPValue_Ofs + 4 * i + 4 <= FLASHCOUNT_OFS + Graph_Space, BitConverter.ToInt32(RxData, DSPValue_Ofs + 4 * i), -1)
+                    DMMMeter(i) = If(DSPValue_Ofs + 4 * i + 4 <= RESULT_OFS + Graph_Space, BitConverter.ToInt32(RxData, DSPValue_Ofs + 4 * i), -1)
                 Next
                 StartFreq = If(CenterFreq > 0, CenterFreq - FreqRes(ConfigData(DECIMATION)) * Num_X_Values / 2, 0)
                 MkrPos = GRAPH_X_OFS + ConfigData(MKR)
