@@ -37,7 +37,7 @@ Partial Module Defs
 
     Public Sub ShowRecGraphData(ByVal gr As Graphics)
         Dim i As Integer
-        Dim XVal As Single, x1 As Short, x2 As Short
+        Dim x1 As Short, x2 As Short
         Dim YVal As Single, y1 As Single, y2 As Single
         Dim ymin As Single, ymax As Single, yscale As Single
         Dim RecgraphPen As Pen
@@ -211,7 +211,6 @@ Partial Module Defs
         Return (Tmp)
     End Function
     Public Function DaysInYear(ByVal yy As Short) As Short
-        Dim year As Byte
 
         If IsLeapYear(yy) Then
             Return (366)
@@ -244,7 +243,6 @@ Partial Module Defs
     ''' ILoss, NEXT, FEXT. These parameters hide the module constants of the same names.
     ''' </summary>
     Public Sub ProgTemplate(ByVal obj As Object, ByVal Freq() As Byte, ByVal Noise() As Byte, ByVal RLoss() As Byte, ByVal LCL() As Byte, ByVal ILoss() As Byte, ByVal NEXTALK() As Byte, ByVal FEXTALK() As Byte, ByVal addr As Short)
-        Dim armedstate As Boolean
         Dim i As Byte
         TxPCEEPROMCMD(obj, EEPROMWRITEBLOCKCMD, addr, 12)
         For i = 0 To 7

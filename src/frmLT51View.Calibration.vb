@@ -1,7 +1,6 @@
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Public Class frmLT51View
-    Inherits System.Windows.Forms.Form
 
     Public WithEvents SerialPortUSB As System.IO.Ports.SerialPort
     Public WithEvents picLCDScreen As System.Windows.Forms.PictureBox
@@ -22,7 +21,7 @@ Partial Public Class frmLT51View
             Next
             ProgCalFreqResp(Me, 1)
 
-            connectLT51(Me)
+            ConnectLT51(Me)
             MsgBox("LT51 RX INPUT Frequency Response. Must be BATT powered. TestBox: TX=O/C, RTX=O/C.")
 
             printDebugRAM("Configuring Instruments....." + vbNewLine)
@@ -144,7 +143,7 @@ Partial Public Class frmLT51View
             Next
             ProgCalFreqResp(Me, 0)
 
-            connectLT51(Me)
+            ConnectLT51(Me)
             parseInstrCommand("CONNECT:INSTR0:USB0::2391::1543::MY47004761::0::INSTR")
             MsgBox("LT51 TX OUTPUT Frequency Response. Must be BATT powered. TestBox: TX=O/C, RTX=O/C.")
 
@@ -338,7 +337,7 @@ Partial Public Class frmLT51View
 
     Private Sub btnCalibrateFDR_Click(sender As Object, e As EventArgs) Handles btnCalibrateFDR.Click
         'Needs to go and collect baseline values at 50kz - 1.1MHz, and in the QPHASE
-        Dim DebugRam, PhaseIndex As Short
+        Dim ByteIndex, PhaseIndex As Short
         Dim FDRFreq As Long
         Dim TempDataRead As Byte()
         Dim FreqResp, FDROffset As Short
@@ -347,12 +346,12 @@ Partial Public Class frmLT51View
             'Clear the CAL corrections passed to the LT51
             txtDebugRAM.Text = "Clearing IPHASE/QPHASE correction constants... "
             'first clear the FDR correction constants from the LT51
-            TxPCEEPROMCMD(Me, 165, 0, 1)
-            TxPCEEPROMCMD(Me, 171, 7344, 105)
+            TxPCEEPROMCMD(Me, EEPROMUNPROTECTCMD, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMWRITEBLOCKCMD, E2P_ICORRECTIONS, 105)
 
             'fill 420 x into the serial buffer, plus 420 y to xfr to the LT51
-            For DebugRam = 0 To 840
-                TxData(DebugRam) = 0
+            For ByteIndex = 0 To 840
+                TxData(ByteIndex) = 0
             Next
             SerialPortUSB.Open()
             SerialPortUSB.Write(TxData, 0, 840)
@@ -364,13 +363,13 @@ Partial Public Class frmLT51View
             CommsDelay(Me, 50)
             SerialPortUSB.Close()
 
-            TxPCEEPROMCMD(Me, 166, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMPROTECTCMD, 0, 1)
             txtDebugRAM.Text = "Finished" + vbNewLine
         End If
 
         txtDebugRAM.Text = "LT51 FDR Calibration" + vbNewLine
 
-        connectLT51(Me)
+        ConnectLT51(Me)
 
         printDebugRAM("Configuring Instruments....." + vbNewLine)
         parseInstrCommand("LT51:HOOK:ONHOOK")
@@ -433,8 +432,8 @@ Partial Public Class frmLT51View
         Next
 
         printDebugRAM("Storing new Calibration values....." + vbNewLine)
-        TxPCEEPROMCMD(Me, 165, 0, 1)
-        TxPCEEPROMCMD(Me, 171, 7344, 105)
+        TxPCEEPROMCMD(Me, EEPROMUNPROTECTCMD, 0, 1)
+        TxPCEEPROMCMD(Me, EEPROMWRITEBLOCKCMD, E2P_ICORRECTIONS, 105)
 
         PhaseIndex = 0
         For FreqResp = 0 To 419
@@ -454,7 +453,7 @@ Partial Public Class frmLT51View
         CommsDelay(Me, 50)
         SerialPortUSB.Close()
 
-        TxPCEEPROMCMD(Me, 166, 0, 1)
+        TxPCEEPROMCMD(Me, EEPROMPROTECTCMD, 0, 1)
         printDebugRAM("Finished" + vbNewLine)
     End Sub
 

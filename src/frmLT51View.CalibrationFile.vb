@@ -5,7 +5,6 @@ Imports Microsoft.VisualBasic.DateAndTime
 
 
 Partial Public Class frmLT51View
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Reads the first line of the chosen calibration file and lists each field as a label and

@@ -1,6 +1,5 @@
 Imports System.IO
 Partial Public Class frmLT51View
-    Inherits System.Windows.Forms.Form
 
     Public WithEvents txtInfo As System.Windows.Forms.TextBox
     Friend WithEvents txtBattVoltage As System.Windows.Forms.TextBox
@@ -22,7 +21,7 @@ Partial Public Class frmLT51View
     Private Sub btnBattVoltage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBattVoltage.Click
 
 
-        TxPCMEMWRITECMD(Me, &HAC, 0, 0, 0, 0)
+        TxPCMEMWRITECMD(Me, CONFIGLT51CMD, 0, 0, 0, 0)
         ' The raw byte is offset by 300 and then divided by 100. For example, a byte of 120 gives
         ' (120 + 300) / 100 = 4.2 V.
         txtBattVoltage.Text = CStr(Val((CInt(Defs.RxData(33)) + 300) / 100)) & " V"
@@ -49,11 +48,11 @@ Partial Public Class frmLT51View
 
             txtRxData = ""
             If OpenFile(CurrentFilename, "O", 2) = True Then
-                myAddress = &H1900
+                myAddress = CALSTART
                 ' This reads 64 bytes, &H1900 to &H193F, the same range that
                 ' btnProgramCalValues_Click writes back from one line at two characters per byte.
                 For j = &H0 To &H3F
-                    TxPCEEPROMCMD(Me, &HA4, myAddress, 1)
+                    TxPCEEPROMCMD(Me, EEPROMREADCMD, myAddress, 1)
                     If PCSYNCok = True Then
                         Print(2, myHex(RxData(0)))
                         txtInfo.Text = txtInfo.Text & myHex(RxData(0))
@@ -87,19 +86,19 @@ Partial Public Class frmLT51View
             If OpenFile(CurrentFilename, "I", 2) = True Then
                 txtRxData = LineInput(2)
 
-                ' The writes are bracketed by the &HA5 and &HA6 commands; keep that order.
-                Call TxPCEEPROMCMD(Me, &HA5, 0, 0)
+                ' The writes are bracketed by the unprotect and protect commands; keep that order.
+                Call TxPCEEPROMCMD(Me, EEPROMUNPROTECTCMD, 0, 0)
                 j = &H1
-                For i = &H1900 To &H193F
+                For i = CALSTART To &H193F
                     ' Each address takes the next two hex characters, so "3F" gives 63. Past the
                     ' end of the line, Mid returns "" and Val("&H") gives 0, so a short file
                     ' programs zeros. The frequency adjust values are written only when ticked.
                     myData = CInt(Val("&H" & Mid(txtRxData, j, 2)))
-                    If chbProgFreqCalValues.Checked Or i < CALDDSCONSTADDR Or i > CALDSPFRQERRORADDR Then Call TxPCEEPROMCMD(Me, &HA3, i, myData)
+                    If chbProgFreqCalValues.Checked Or i < CALDDSCONSTADDR Or i > CALDSPFRQERRORADDR Then Call TxPCEEPROMCMD(Me, EEPROMWRITECMD, i, myData)
                     txtInfo.Text = txtInfo.Text & Mid(txtRxData, j, 2)
                     j = j + 2
                 Next i
-                TxPCEEPROMCMD(Me, &HA6, 0, 0)
+                TxPCEEPROMCMD(Me, EEPROMPROTECTCMD, 0, 0)
             End If
         Catch Myexception
             MsgBox(Myexception.Message)

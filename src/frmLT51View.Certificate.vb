@@ -5,7 +5,6 @@ Imports System.Text
 
 
 Partial Public Class frmLT51View
-    Inherits System.Windows.Forms.Form
 
 
 

@@ -4,7 +4,6 @@ Option Explicit On
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Public Class frmLT51View
-	Inherits System.Windows.Forms.Form
     Dim VISAinterfaceOpen As Integer
     Dim defrm As Integer
     Dim vi(4) As Integer
@@ -34,7 +33,7 @@ Partial Public Class frmLT51View
 
             Dim rd As New VB6.FixedLengthString(200)
 
-            Dim w00 As String
+            Dim ResourceName As String
 
             ' The default resource manager is opened once and shared by every later connection.
             If VISAinterfaceOpen = 0 Then
@@ -42,10 +41,10 @@ Partial Public Class frmLT51View
                 VISAinterfaceOpen = 1
             End If
 
-            w00 = Mid$(InputLine, 16)
+            ResourceName = Mid$(InputLine, 16)
             ' Line format is "CONNECT:INSTRn,resource". Character 14 is the vi() slot, and the
             ' resource starts at 16. A non-digit slot makes CByte throw.
-            viOpen(defrm, w00, 0, 0, vi(CByte(Mid$(InputLine, 14, 1))))
+            viOpen(defrm, ResourceName, 0, 0, vi(CByte(Mid$(InputLine, 14, 1))))
 
             ' Serial (ASRL) resources skip *RST and *IDN?, so "COM port" is logged in place of an
             ' ID.

@@ -4,7 +4,6 @@ Option Explicit On
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Public Class frmLT51View
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' The reading each source gave while relative mode was off: 0 for the instruments, 1 to 3
@@ -502,10 +501,10 @@ Partial Public Class frmLT51View
         If Box.SelectedIndex < 0 Then Exit Sub
         Dim Address As Short = If(Box Is cbxModel, E2P_MODEL, If(Box Is cbxPCBRev, E2P_PCBREV, E2P_BUILDOPT))
         Try
-            TxPCEEPROMCMD(Me, &HA5, 0, 1)
-            TxPCEEPROMCMD(Me, &HA3, Address, Val(Box.Text))
-            TxPCEEPROMCMD(Me, &HA6, 0, 1)
-            TxPCEEPROMCMD(Me, &HA4, Address, 1)
+            TxPCEEPROMCMD(Me, EEPROMUNPROTECTCMD, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMWRITECMD, Address, Val(Box.Text))
+            TxPCEEPROMCMD(Me, EEPROMPROTECTCMD, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMREADCMD, Address, 1)
             If Box Is cbxModel Then lblModelValue.Text = myHex(RxData(0))
             If Box Is cbxPCBRev Then lblPCBRevValue.Text = VB6.Format(RxData(0), "00")
             If Box Is cbxOpt Then lblBuildOptValue.Text = myHex(RxData(0))
@@ -518,13 +517,13 @@ Partial Public Class frmLT51View
     Private Sub btnProgTemplates_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnProgTemplates.Click
         Try
             InitialiseTemplates()
-            TxPCEEPROMCMD(Me, &HA5, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMUNPROTECTCMD, 0, 1)
             ProgTemplate(Me, templateADSL2PLUSFreq, templateADSL2PLUSNoise, templateADSL2PLUSRLoss, templateADSL2PLUSLCL, templateADSL2PLUSILoss, templateADSL2PLUSNEXT, templateADSL2PLUSFEXT, E2P_TEMPLATES_ADSL2PLUS)
             ProgTemplate(Me, templateADSL2Freq, templateADSL2Noise, templateADSL2RLoss, templateADSL2LCL, templateADSL2ILoss, templateADSL2NEXT, templateADSL2FEXT, E2P_TEMPLATES_ADSL2)
             ProgTemplate(Me, templateADSLFreq, templateADSLNoise, templateADSLRLoss, templateADSLLCL, templateADSLILoss, templateADSLNEXT, templateADSLFEXT, E2P_TEMPLATES_ADSL)
             ProgTemplate(Me, templateSHDSLFreq, templateSHDSLNoise, templateSHDSLRLoss, templateSHDSLLCL, templateSHDSLILoss, templateSHDSLNEXT, templateSHDSLFEXT, E2P_TEMPLATES_SHDSL)
             ProgTemplate(Me, templatePOTSFreq, templatePOTSNoise, templatePOTSRLoss, templatePOTSLCL, templatePOTSILoss, templatePOTSNEXT, templatePOTSFEXT, E2P_TEMPLATES_POTS)
-            TxPCEEPROMCMD(Me, &HA6, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMPROTECTCMD, 0, 1)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try

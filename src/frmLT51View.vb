@@ -4,7 +4,6 @@ Option Explicit On
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Public Class frmLT51View
-	Inherits System.Windows.Forms.Form
     Dim CurrentFilename As String ' name of current file
 
     Friend WithEvents boxOpenFile As System.Windows.Forms.OpenFileDialog
@@ -33,7 +32,6 @@ Partial Public Class frmLT51View
         Dim Symbol_Page As Byte
         Dim Symbol_Offset As Short
         Dim Symbol_Bytes As Byte
-        Dim CurrentRAMByte As Byte
         Dim OutputString As String
 
         Try
@@ -60,7 +58,7 @@ Partial Public Class frmLT51View
                 Symbol_StartPage = Val("&H" & Mid(TheSymbol, Symbol_Offset + 3, 2))
             End If
 
-            TxPCMEMREADCMD(Me, &HA1, Symbol_Page, Symbol_StartPage, Symbol_Bytes)
+            TxPCMEMREADCMD(Me, MEMREADCMD, Symbol_Page, Symbol_StartPage, Symbol_Bytes)
 
             If PCSYNCok Then
 
@@ -169,16 +167,16 @@ Partial Public Class frmLT51View
     Private Sub txtPCBRevValue_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPCBRevValue.Leave
         ' PCBRev change
         Try
-            ' &HA5 and &HA6 bracket every write to the protected area; the write must sit between
+            ' Unprotect and protect bracket every write to the protected area; the write must sit between
             ' them.
-            TxPCEEPROMCMD(Me, &HA5, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMUNPROTECTCMD, 0, 1)
 
             txtPCBRevValue.Text = VB6.Format(txtPCBRevValue.Text, "00")
             ' The PCB Rev is stored as its decimal value, e.g. "21" is written as the byte 21
             ' (&H15), and it is shown with "00" to match the combo labels.
-            TxPCEEPROMCMD(Me, &HA3, &H1801, Val(txtPCBRevValue.Text))
+            TxPCEEPROMCMD(Me, EEPROMWRITECMD, E2P_PCBREV, Val(txtPCBRevValue.Text))
 
-            TxPCEEPROMCMD(Me, &HA6, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMPROTECTCMD, 0, 1)
         Catch exc As Exception
             MsgBox(exc.Message)
         End Try
@@ -188,23 +186,23 @@ Partial Public Class frmLT51View
         ' write Serial No to EEPROM first
         Dim WriteData As Byte
         Try
-            TxPCEEPROMCMD(Me, &HA5, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMUNPROTECTCMD, 0, 1)
 
             txtSerialNoValue.Text = VB6.Format(txtSerialNoValue.Text, "00000")
             ' Serial is stored low byte first: 1234 gives &HD2 at &H1803 and &H04 at &H1804.
             ' Values above 65535 lose their upper bits.
             WriteData = Val(txtSerialNoValue.Text) And 255
 
-            TxPCEEPROMCMD(Me, &HA3, &H1803, WriteData)
+            TxPCEEPROMCMD(Me, EEPROMWRITECMD, E2P_SERIALNO, WriteData)
 
             WriteData = (Val(txtSerialNoValue.Text) \ 256) And 255
-            TxPCEEPROMCMD(Me, &HA3, &H1804, WriteData)
+            TxPCEEPROMCMD(Me, EEPROMWRITECMD, E2P_SERIALNO + 1, WriteData)
 
-            TxPCEEPROMCMD(Me, &HA6, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMPROTECTCMD, 0, 1)
 
             ' Reads the two bytes back after the bracket closes, so the label shows what the
             ' device holds rather than what was typed.
-            TxPCEEPROMCMD(Me, &HA4, &H1803, 2)
+            TxPCEEPROMCMD(Me, EEPROMREADCMD, E2P_SERIALNO, 2)
 
             If PCSYNCok Then
                 lblSerialNoValue.Text = VB6.Format(((RxData(1) * 256) + RxData(0)), "00000")
@@ -218,7 +216,7 @@ Partial Public Class frmLT51View
     Private Sub cmdRead_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnEepromRead.Click
         ' read eeprom at address and display results
         Try
-            TxPCEEPROMCMD(Me, &HA4, Val("&h" & txtEepromAddress.Text), 1)
+            TxPCEEPROMCMD(Me, EEPROMREADCMD, Val("&h" & txtEepromAddress.Text), 1)
 
             If PCSYNCok Then lblEepromValue.Text = Format(Hex(RxData(0)), "")
         Catch exc As Exception
@@ -229,18 +227,18 @@ Partial Public Class frmLT51View
     Private Sub cmdWrite_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnEepromWrite.Click
         ' write to eeprom at address
         Try
-            ' 6144 is &H1800, where the protected area starts; the model, PCB Rev, build options
+            ' E2P_PROTECTED is &H1800, where the protected area starts; the model, PCB Rev, build options
             ' and serial number live at &H1800-&H1804.
-            If Val("&h" & txtEepromAddress.Text) >= 6144 Then
+            If Val("&h" & txtEepromAddress.Text) >= E2P_PROTECTED Then
                 If MsgBox("Writing to Protected Area. Do you want to continue?", vbQuestion + vbYesNo) = vbNo Then Exit Sub
-                TxPCEEPROMCMD(Me, &HA5, 0, 0)
+                TxPCEEPROMCMD(Me, EEPROMUNPROTECTCMD, 0, 0)
             End If
 
             ' The address is parsed as hex, but the value is parsed as decimal unless it is typed
             ' with an "&H" prefix.
-            TxPCEEPROMCMD(Me, &HA3, Val("&h" & txtEepromAddress.Text), Val(txtEepromValue.Text))
+            TxPCEEPROMCMD(Me, EEPROMWRITECMD, Val("&h" & txtEepromAddress.Text), Val(txtEepromValue.Text))
 
-            If Val("&h" & txtEepromAddress.Text) >= 6144 Then TxPCEEPROMCMD(Me, &HA6, 0, 0)
+            If Val("&h" & txtEepromAddress.Text) >= E2P_PROTECTED Then TxPCEEPROMCMD(Me, EEPROMPROTECTCMD, 0, 0)
 
             ' Re-reads the address so the label shows the value now stored.
             cmdRead_Click(Me, New System.EventArgs())
@@ -253,12 +251,12 @@ Partial Public Class frmLT51View
     Private Sub btnResetLT51_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnResetLT51.Click
         ' need to lock out serial shell, PCB Rev is in protected area
         Try
-            TxPCEEPROMCMD(Me, &HA5, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMUNPROTECTCMD, 0, 1)
 
-            ' &HFF goes into the protected area at &H183C, so it uses the same &HA5/&HA6 bracket.
-            TxPCEEPROMCMD(Me, &HA3, &H183C, 255)
+            ' &HFF goes into the protected area at &H183C, so it uses the same unprotect/protect bracket.
+            TxPCEEPROMCMD(Me, EEPROMWRITECMD, E2P_POWERDOWN, 255)
 
-            TxPCEEPROMCMD(Me, &HA6, 0, 1)
+            TxPCEEPROMCMD(Me, EEPROMPROTECTCMD, 0, 1)
 
             ' The user is told to remove power rather than use the ON/OFF button.
             MsgBox("Disconnect Power to LT51 - do NOT use ON/OFF button")
@@ -332,23 +330,23 @@ Partial Public Class frmLT51View
             cbxPCBRev.Items.Add("74 - Rev7-PLC,75-135-600+RFL")
 
             ' get current Model
-            TxPCEEPROMCMD(Me, &HA4, &H1800, 1)
+            TxPCEEPROMCMD(Me, EEPROMREADCMD, E2P_MODEL, 1)
 
             If PCSYNCok Then lblModelValue.Text = myHex(RxData(0))
 
             ' get current PCB Rev
-            TxPCEEPROMCMD(Me, &HA4, &H1801, 1)
+            TxPCEEPROMCMD(Me, EEPROMREADCMD, E2P_PCBREV, 1)
 
             ' Decimal here, unlike model and options, to match the PCB Rev combo labels.
             If PCSYNCok Then lblPCBRevValue.Text = VB6.Format(RxData(0), "00")
 
             ' get current Build options
-            TxPCEEPROMCMD(Me, &HA4, &H1802, 1)
+            TxPCEEPROMCMD(Me, EEPROMREADCMD, E2P_BUILDOPT, 1)
 
             If PCSYNCok Then lblBuildOptValue.Text = myHex(RxData(0))
 
 
-            TxPCEEPROMCMD(Me, &HA4, &H1803, 2)
+            TxPCEEPROMCMD(Me, EEPROMREADCMD, E2P_SERIALNO, 2)
 
             If PCSYNCok Then
                 lblSerialNoValue.Text = VB6.Format(((RxData(1) * 256) + RxData(0)), "00000")
