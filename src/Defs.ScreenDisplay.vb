@@ -67,7 +67,7 @@ Partial Module Defs
                 If (usPtr + 2 > UploadScreenBytes - 1) Then Throw New LT51Exception("Error: Insufficient UploadScreen bytes")
                 '
                 Select Case UploadScreenData(usPtr + 0)       ' zero ptr is the Command
-                    Case 0
+                    Case PCDRAWFONT
                         Dim fontPtr As Short                           ' Activates the FONT loading
                         Dim mask, fontY, fontChar As Short
                         Dim fontByte As Byte
@@ -148,7 +148,7 @@ Partial Module Defs
                             usPtr = usPtr + (fontChar * fontY) + 5      ' point to the next command
                         End If
                         '
-                    Case 1
+                    Case PCDRAWFONTBIG
                         Dim fontPtr As Short                           ' Activates the FONT loading
                         Dim mask, fontY, fontChar As Short
                         Dim fontByte As Byte
@@ -206,7 +206,7 @@ Partial Module Defs
                             usPtr = usPtr + (fontChar * fontY) + 5   ' point to the next command
                         End If
                         '
-                    Case 5
+                    Case PCDRAWIMAGE
                         Dim fontPtr As Short                           ' Activates the FONT loading
                         Dim mask, fontY, fontChar As Short
                         Dim fontByte As Byte
@@ -249,7 +249,7 @@ Partial Module Defs
                         '
                         usPtr = usPtr + (fontChar * fontY) + 5   ' point to the next command
                         '
-                    Case 4
+                    Case PCDRAWGRAPH
                         Dim frmX, toX, frmY, toY As Short
                         '
                         ' Draw the Stat Test Graph
@@ -291,7 +291,7 @@ Partial Module Defs
                         ' This skips the command byte plus one byte per sample.
                         usPtr = usPtr + Num_X_Values + 1
                         '
-                    Case 2, 3                        ' LINE = 10 bytes, COMMENT = 9 bytes
+                    Case PCDRAWLINE, PCDRAWBLOCK                        ' LINE = 10 bytes, COMMENT = 9 bytes
                         Dim lineX1, lineY1, lineX2, lineY2 As Short
 
                         '
@@ -309,7 +309,7 @@ Partial Module Defs
                             '
                             If UploadScreenData(usPtr + 10) = 0 Then
                                 ' Fill with white = erase
-                                If UploadScreenData(usPtr) = 2 Then
+                                If UploadScreenData(usPtr) = PCDRAWLINE Then
                                     Call gr.DrawLine(Pens.White, lineX1, lineY1, lineX2, lineY2)
                                 Else
                                     ' GDI+ fills w by h, leaving out the right and bottom edges,
@@ -319,7 +319,7 @@ Partial Module Defs
                                     Call gr.FillRectangle(Brushes.White, lineX1, lineY1, lineX2 - lineX1, lineY2 - lineY1)
                                 End If
                             Else
-                                If UploadScreenData(usPtr) = 2 Then
+                                If UploadScreenData(usPtr) = PCDRAWLINE Then
                                     '
                                     ' Drawing a line
                                     '
@@ -413,14 +413,14 @@ Partial Module Defs
                             '
                             If UploadScreenData(usPtr + 8) = 0 Then
                                 ' Fill with white = erase
-                                If UploadScreenData(usPtr) = 2 Then
+                                If UploadScreenData(usPtr) = PCDRAWLINE Then
                                     Call gr.DrawLine(Pens.White, lineX1, lineY1, lineX2, lineY2)
                                 Else
                                     Call gr.DrawRectangle(Pens.White, lineX1, lineY1, lineX2 - lineX1, lineY2 - lineY1)
                                     Call gr.FillRectangle(Brushes.White, lineX1, lineY1, lineX2 - lineX1, lineY2 - lineY1)
                                 End If
                             Else
-                                If UploadScreenData(usPtr) = 2 Then
+                                If UploadScreenData(usPtr) = PCDRAWLINE Then
                                     '
                                     ' Drawing a line
                                     '

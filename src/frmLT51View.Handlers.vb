@@ -172,12 +172,12 @@ Partial Public Class frmLT51View
             For i As Integer = 0 To NUM_X_RECVALUES - 1
                 Sample = Int(RecGraphXStart + RecGraphXScale * i)
                 If Sample >= NumRecorderResults Then Exit For
-                lstGraphValues.Items.Add(DisplayDateTime(StartYear, StartMonth, StartDay, Sample * RecSamplingInterval(ConfigData(36))) & vbTab & _
+                lstGraphValues.Items.Add(DisplayDateTime(StartYear, StartMonth, StartDay, Sample * RecSamplingInterval(ConfigData(RECINTERVAL))) & vbTab & _
                     VB6.Format(BitConverter.ToInt16(RecResultArray, 2 * Sample) / 100, "0.00"))
             Next
         ElseIf LCDDisplay = LCDGRAPHDISPLAY Then
             For i As Integer = 0 To Num_X_Values - 1
-                lstGraphValues.Items.Add(formatFREQ5(StartFreq + FreqRes(ConfigData(4)) * i) & " kHz" & vbTab & _
+                lstGraphValues.Items.Add(formatFREQ5(StartFreq + FreqRes(ConfigData(DECIMATION)) * i) & " kHz" & vbTab & _
                     VB6.Format(GraphData(i) / 100, "0.00") & getYAXISUnits())
             Next
         End If

@@ -49,7 +49,7 @@ Public Class ConfigurationTests
         OnUI(Sub() W().btnUpdateLT51.PerformClick())
         Assert.NotEqual(1, CInt(ByBandwidth))
         Assert.Equal(ByBandwidth, Defs.ConfigData(Defs.DECIMATION))
-        Assert.Equal(CInt(Defs.RBWFILTER), CInt(Defs.ConfigData(13)))
+        Assert.Equal(CInt(Defs.RBWFILTER), CInt(Defs.ConfigData(Defs.FILTER)))
     End Sub
 
     <Fact>
