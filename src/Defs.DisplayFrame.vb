@@ -401,7 +401,7 @@ Partial Module Defs
         fsize = gr.MeasureString(HookStrings(ConfigData(HOOK)), FontRS8)
         gr.DrawString(HookStrings(ConfigData(HOOK)), FontRS8, Brushes.White, LCD_X_OFS + Num_X_Values - 4 - fsize.Width / 2, LCD_Y_OFS + AVG_YOffset - 14)
         TestSaveString = TestSaveString & "Hook Status," & HookStrings(ConfigData(HOOK)) & vbCrLf
-        If LCDDisplay <> LCDDMMDISPLAY Then '2
+        If LCDDisplay <> LCDDMMDISPLAY Then
 
             ' do Startpage or frequency value here
             If tservmode = TDRValue Then
