@@ -496,7 +496,7 @@ Partial Public Class frmLT51View
     ''' Model, PCB Rev and Build Opt.: the chosen entry's number is written to its protected byte
     ''' the way txtPCBRevValue_Leave writes the PCB rev, and its label shows what the unit now holds.
     ''' </summary>
-    Private Sub cbxFactory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxModel.SelectedIndexChanged, cbxPCBRev.SelectedIndexChanged, cbxOpt.SelectedIndexChanged
+    Private Sub cbxFactory_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxModel.SelectionChangeCommitted, cbxPCBRev.SelectionChangeCommitted, cbxOpt.SelectionChangeCommitted
         Dim Box As ComboBox = sender
         If Box.SelectedIndex < 0 Then Exit Sub
         Dim Address As Short = If(Box Is cbxModel, E2P_MODEL, If(Box Is cbxPCBRev, E2P_PCBREV, E2P_BUILDOPT))

@@ -73,7 +73,7 @@ Partial Public Class frmLT51View
                         OutputString = OutputString & myHex(RxData(3)) & myHex(RxData(2)) & myHex(RxData(1)) & myHex(RxData(0)) & " "
                     Case Else
                         While (Symbol_Offset < Symbol_Bytes)
-                            OutputString = OutputString & VB6.Format(Hex(RxData(Symbol_Offset)), "0#") & " "
+                            OutputString = OutputString & myHex(RxData(Symbol_Offset)) & " "
                             If ((Symbol_Offset + 1) Mod 16 = 0) Then
                                 OutputString = OutputString & vbNewLine
                             End If

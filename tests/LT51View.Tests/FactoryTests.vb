@@ -54,9 +54,33 @@ Public Class FactoryTests
                  w.lstSymbols.Focus()
                  w.lstSymbols.SelectedIndex = 1
                  Assert.Equal({"Battery  0214  002", "Buffer  0200  008", "Counter  0210  004"}, w.lstSymbols.Items.Cast(Of String)().ToArray())
-                 Assert.StartsWith("Buffer  0200  008 :" & vbNewLine & "12 34 56 78 9A BC DE F0 " & vbNewLine, w.txtDebugRAM.Text)
+                 ' Every byte shows two digits, 0D and 0E too.
+                 Assert.StartsWith("Buffer  0200  008 :" & vbNewLine & "12 34 56 78 9A BC 0D 0E " & vbNewLine, w.txtDebugRAM.Text)
              End Sub)
     End Sub
+
+    ''' <summary>
+    ''' Opens the box with a click on its arrow, as a user does, then clicks entry Index of its list, or
+    ''' presses Escape where Index is -1, and gives the label's text once it changes (or after 5 s).
+    ''' </summary>
+    Private Shared Function Choose(ByVal Box As ComboBox, ByVal Index As Integer, ByVal Label As Label) As String
+        Dim Arrow, Entry As Point
+        Dim Before As String = Nothing, Shown As String = Nothing
+        OnUI(Sub()
+                 Arrow = Box.PointToScreen(New Point(Box.Width - 8, Box.Height \ 2))
+                 Entry = Box.PointToScreen(New Point(20, Box.Height + Box.ItemHeight * Index + Box.ItemHeight \ 2))
+                 Before = Label.Text
+             End Sub)
+        Xdotool("mousemove " & Arrow.X & " " & Arrow.Y & " click 1")
+        Threading.Thread.Sleep(1000)
+        Xdotool(If(Index < 0, "key Escape", "mousemove " & Entry.X & " " & Entry.Y & " click 1"))
+        For Tries As Integer = 1 To 25
+            Threading.Thread.Sleep(200)
+            OnUI(Sub() Shown = Label.Text)
+            If Shown <> Before Then Exit For
+        Next
+        Return Shown
+    End Function
 
     <Fact>
     Public Sub NewSerialNumberPcbRevAndModelAreWrittenAndReadBack()
@@ -67,16 +91,24 @@ Public Class FactoryTests
                  w.txtPCBRevValue.Focus()
                  Assert.Equal("04321", w.lblSerialNoValue.Text)
                  w.txtPCBRevValue.Text = "33"
-                 w.txtSerialNoValue.Focus()
-                 w.cbxOpt.SelectedItem = "2 - AD5444/AD9649"
-                 Assert.Equal("02", w.lblBuildOptValue.Text)
-                 w.cbxPCBRev.SelectedItem = "72 - Rev7-PLC,50-75-600+RFL"
-                 Assert.Equal("72", w.lblPCBRevValue.Text)
                  ' Leaves the serial box now, so that no later focus change writes it to another unit.
                  w.txtEepromAddress.Focus()
              End Sub)
+        Assert.Equal("02", Choose(w.cbxOpt, 2, w.lblBuildOptValue))
+        Assert.Equal("24", Choose(w.cbxPCBRev, 4, w.lblPCBRevValue))
         Assert.Equal("E1", Eeprom("1803"))
-        Assert.Equal("48", Eeprom("1801")) ' 72, written as a decimal byte
+        Assert.Equal("18", Eeprom("1801")) ' 24, written as a decimal byte
+
+        ' On a later visit the box may still hold the chosen entry's text; opening it writes nothing.
+        OnUI(Sub()
+                 w.TabCtlOpts.SelectedTab = w.TabUpload
+                 w.TabCtlOpts.SelectedTab = w.TabFactory
+                 w.txtPCBRevValue.Focus()
+                 w.txtPCBRevValue.Text = "33"
+                 w.txtEepromAddress.Focus()
+             End Sub)
+        Choose(w.cbxPCBRev, -1, w.lblPCBRevValue)
+        Assert.Equal("21", Eeprom("1801"))
     End Sub
 
     <Fact>

@@ -100,6 +100,14 @@ Public Module Harness
         Return Socat
     End Function
 
+    ''' <summary>Runs xdotool, which moves the mouse and presses keys on the X display, and gives what it printed.</summary>
+    Public Function Xdotool(ByVal Arguments As String) As String
+        Dim p = Process.Start(New ProcessStartInfo("xdotool", Arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim Output As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return Output
+    End Function
+
     '''<summary>Ends socat as a user would, so that it removes its port file.</summary>
     Public Sub StopStandIn(ByVal Socat As Process)
         If Not Socat.HasExited Then Process.Start("kill", Socat.Id.ToString()).WaitForExit()

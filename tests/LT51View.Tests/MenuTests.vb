@@ -13,13 +13,6 @@ Public Class MenuTests
         Assert.Equal("LT51View" & vbNewLine & "Version 1.0.0.0", Shown)
     End Sub
 
-    Private Shared Function Xdotool(ByVal Arguments As String) As String
-        Dim p = Process.Start(New ProcessStartInfo("xdotool", Arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim Output As String = p.StandardOutput.ReadToEnd()
-        p.WaitForExit()
-        Return Output
-    End Function
-
     ''' <summary>Starts the program on its own, as the README does, runs the steps on its window and ends it.</summary>
     Private Shared Sub OnItsOwn(ByVal Steps As Action(Of Process, String))
         Dim Before As String() = Xdotool("search --name ^LT51View$").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
