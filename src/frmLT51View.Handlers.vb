@@ -495,14 +495,14 @@ Partial Public Class frmLT51View
     ''' <summary>
     ''' Model, PCB Rev and Build Opt.: the chosen entry's number is written to its protected byte
     ''' the way txtPCBRevValue_Leave writes the PCB rev, and its label shows what the unit now holds.
+    ''' The entry is read from SelectedItem: Windows updates Text only after this event.
     ''' </summary>
     Private Sub cbxFactory_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxModel.SelectionChangeCommitted, cbxPCBRev.SelectionChangeCommitted, cbxOpt.SelectionChangeCommitted
         Dim Box As ComboBox = sender
-        If Box.SelectedIndex < 0 Then Exit Sub
         Dim Address As Short = If(Box Is cbxModel, E2P_MODEL, If(Box Is cbxPCBRev, E2P_PCBREV, E2P_BUILDOPT))
         Try
             TxPCEEPROMCMD(Me, EEPROMUNPROTECTCMD, 0, 1)
-            TxPCEEPROMCMD(Me, EEPROMWRITECMD, Address, Val(Box.Text))
+            TxPCEEPROMCMD(Me, EEPROMWRITECMD, Address, Val(Box.SelectedItem))
             TxPCEEPROMCMD(Me, EEPROMPROTECTCMD, 0, 1)
             TxPCEEPROMCMD(Me, EEPROMREADCMD, Address, 1)
             If Box Is cbxModel Then lblModelValue.Text = myHex(RxData(0))
